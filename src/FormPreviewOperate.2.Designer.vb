@@ -1,0 +1,50 @@
+Partial Class FormPreviewOperate
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents panelFunctionButton As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents panelHyou As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents panelSelecter As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents panelTitle As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents imageListOperate As System.Windows.Forms.ImageList
+    Private WithEvents panelScale As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents panelHoui As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents panelWaku As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents cmdFunctionReturn As System.Windows.Forms.Button
+    Private WithEvents cmdFunctionPaper As System.Windows.Forms.Button
+    Private WithEvents cmdFunctionPrint As System.Windows.Forms.Button
+    Private WithEvents panelZumenGun As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents gridGunList As C1.Win.C1FlexGrid.C1FlexGrid
+    Private WithEvents optGunCalc3 As System.Windows.Forms.RadioButton
+    Private WithEvents optGunCalc0 As System.Windows.Forms.RadioButton
+    Private WithEvents optGunCalc2 As System.Windows.Forms.RadioButton
+    Private WithEvents optGunCalc1 As System.Windows.Forms.RadioButton
+    Private WithEvents txtGunName As System.Windows.Forms.TextBox
+    Private WithEvents lblAngle As System.Windows.Forms.Label
+    Private WithEvents picGunFillPattern As System.Windows.Forms.PictureBox
+    Private WithEvents picGunFillColor As System.Windows.Forms.PictureBox
+    Private WithEvents picGunLineColor As System.Windows.Forms.PictureBox
+    Private WithEvents optGunDisplay1 As System.Windows.Forms.RadioButton
+    Private WithEvents optGunDisplay0 As System.Windows.Forms.RadioButton
+    Private WithEvents lblGunFillPattern As System.Windows.Forms.Label
+    Private WithEvents lblGunFillColor As System.Windows.Forms.Label
+    Private WithEvents lblGunLineColor As System.Windows.Forms.Label
+    Private WithEvents lblGunName As System.Windows.Forms.Label
+    Private WithEvents panelSoukatu As System.Windows.Forms.FlowLayoutPanel
+    Private WithEvents radioSelecterHyou As System.Windows.Forms.RadioButton
+    Private WithEvents radioSelecterZumen As System.Windows.Forms.RadioButton
+    Private WithEvents radioSelecterWaku As System.Windows.Forms.RadioButton
+    Private WithEvents radioSelecterScale As System.Windows.Forms.RadioButton
+    Private WithEvents radioSelecterHoui As System.Windows.Forms.RadioButton
+    Private WithEvents radioSelecterTitle As System.Windows.Forms.RadioButton
+    Private WithEvents cmdTitleAdd As System.Windows.Forms.Button
+    Private WithEvents cmdTitleDelete As System.Windows.Forms.Button
+    Private WithEvents gridTitle As C1.Win.C1FlexGrid.C1FlexGrid
+    Private WithEvents lblScaleAngleValue As System.Windows.Forms.Label
+    Private WithEvents sliderScaleAngle As System.Windows.Forms.TrackBar
+    Private WithEvents listScale As System.Windows.Forms.ListBox
+    Private WithEvents txtMenseki7 As System.Windows.Forms.TextBox
+    Private WithEvents vscMenseki5 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki4 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki3 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki6 As System.Windows.Forms.VScrollBar
+End Class

@@ -1,0 +1,52 @@
+Partial Class FormPreviewOperate
+    Inherits System.Windows.Forms.Form
+
+    Private WithEvents vscMenseki7 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki2 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki1 As System.Windows.Forms.VScrollBar
+    Private WithEvents vscMenseki0 As System.Windows.Forms.VScrollBar
+    Private WithEvents txtMenseki0 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki1 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki2 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki3 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki4 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki5 As System.Windows.Forms.TextBox
+    Private WithEvents txtMenseki6 As System.Windows.Forms.TextBox
+    Private WithEvents lblMenseki7 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki5 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki4 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki3 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki2 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki1 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki0 As System.Windows.Forms.Label
+    Private WithEvents lblMenseki6 As System.Windows.Forms.Label
+    Private WithEvents lblHouiAngleValue As Windows.Forms.Label
+    Private WithEvents sliderHouiAngle As Windows.Forms.TrackBar
+    Private WithEvents listHoui As Windows.Forms.ListBox
+    Private WithEvents picWakuColor As Windows.Forms.PictureBox
+    Private WithEvents txtWakuWidth As Windows.Forms.TextBox
+    Private WithEvents lblWaku1B As Windows.Forms.Label
+    Private WithEvents lblWaku2 As Windows.Forms.Label
+    Private WithEvents lblWaku1 As Windows.Forms.Label
+    Private WithEvents panelZumen As Windows.Forms.FlowLayoutPanel
+    Private WithEvents lblZumenKakko As Windows.Forms.Label
+    Private WithEvents txtZumenKakko As Windows.Forms.TextBox
+    Private WithEvents picWakuPattern As Windows.Forms.PictureBox
+    Private WithEvents picWakuFillColor As Windows.Forms.PictureBox
+    Private WithEvents lblWaku3 As Windows.Forms.Label
+    Private WithEvents lblWaku4 As Windows.Forms.Label
+    Private WithEvents radioSelecterGun As Windows.Forms.RadioButton
+    Private WithEvents sliderGunAngle As Windows.Forms.TrackBar
+    Private WithEvents gridSoukatu As C1.Win.C1FlexGrid.C1FlexGrid
+    Private WithEvents radioSelecterSoukatu As Windows.Forms.RadioButton
+    Private WithEvents panelHeader As Windows.Forms.Panel
+    Private WithEvents lblHeader As Windows.Forms.Label
+    Private WithEvents cmdSoukatuAdd As Windows.Forms.Button
+    Private WithEvents cmdSoukatuDelete As Windows.Forms.Button
+    Private WithEvents lblZumenName As Windows.Forms.Label
+    Friend WithEvents cboZumenName As Windows.Forms.ComboBox
+    Private WithEvents lblZumenHen As Windows.Forms.Label
+    Friend WithEvents cboZumenHen As Windows.Forms.ComboBox
+    Private WithEvents panelFont As Windows.Forms.FlowLayoutPanel
+    Private WithEvents lblFontName As Windows.Forms.Label
+End Class
