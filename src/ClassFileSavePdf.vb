@@ -374,7 +374,7 @@ L0:
 
             With Sankaku(SankakuNum)
                 If Len(.GetBangouText(HenNum)) > 0 Then
-                    DrawStringAnglePer(pd, ft, b, .GetBangouText(HenNum), .X(HenNum), .SLY(HenNum), .SLA(HenNum) * (180 / 3.14159265358979), cZoom, Zs, px, py)
+                    DrawStringAnglePer(pd, ft, b, .GetBangouText(HenNum), .SLX(HenNum), .SLY(HenNum), .SLA(HenNum) * (180 / 3.14159265358979), cZoom, Zs, px, py)
                 End If
             End With
 
@@ -391,9 +391,9 @@ L0:
                         End Select
                         ' A position of -1 marks a label with no place, so it is skipped even when
                         ' it has text.
-                        If Len(sBango) > 0 AndAlso .X(i) <> -1 AndAlso .SLY(i) <> -1 Then
+                        If Len(sBango) > 0 AndAlso .SLX(i) <> -1 AndAlso .SLY(i) <> -1 Then
 
-                            DrawStringAnglePer(pd, ft, b, sBango, .X(i), .SLY(i), .SLA(i) * (180 / 3.14159265358979), cZoom, Zs, px, py)
+                            DrawStringAnglePer(pd, ft, b, sBango, .SLX(i), .SLY(i), .SLA(i) * (180 / 3.14159265358979), cZoom, Zs, px, py)
 
                         End If
                     Next

@@ -136,7 +136,10 @@ Public Class ClassHandleDatabase
             con.Close()
         End Try
     End Sub
-    'データベースオープン(ConnectionOpen)
+    'データベースオープン(ConnectionOpen)：キー省略時は固定のキーで開く
+    Public Sub ConnectionOpen()
+        ConnectionOpen("")
+    End Sub
     Public Sub ConnectionOpen(ByVal vKey As Object)
         ConnectionOpen(vKey, False)
     End Sub
@@ -186,7 +189,10 @@ Public Class ClassHandleDatabase
             Err.Clear()
         End If
     End Sub
-    'データベースクローズ(ConnectionClose)
+    'データベースクローズ(ConnectionClose)：キー省略時は固定のキーで閉じる
+    Public Sub ConnectionClose()
+        ConnectionClose("")
+    End Sub
     Public Sub ConnectionClose(ByVal vKey As Object)
         ConnectionClose(vKey, False)
     End Sub

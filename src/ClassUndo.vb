@@ -1,3 +1,4 @@
+Imports EldeBex.Heron3.ThatsNullExtension
 ''' <summary>
 ''' Records undo steps as rows in a private SQLite copy and restores them. Every Friend method runs
 ''' under On Error Resume Next except DeleteUndodataLastOne, so errors are swallowed and never reach

@@ -3,6 +3,14 @@ Option Strict On
 Partial Friend Class FormMakeOperate
     Inherits System.Windows.Forms.Form
 
+    '面積表（gridMenseki）の列
+    Private Const cIdxHenNo As Integer = 0
+    Private Const cIdxHenLength As Integer = 1
+    Private Const cIdxAkaLength As Integer = 2
+    Private Const cIdxAoLength As Integer = 3
+    Private Const cIdxMenseki As Integer = 4
+    Private Const cIdxComment1 As Integer = 5
+
     '-------------------------------------------------------------------------------
     '　機能：入力欄で文字が変化した時生じるイベント
     '　引数：sender    :イベント発生源

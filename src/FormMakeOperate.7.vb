@@ -261,6 +261,10 @@ Partial Friend Class FormMakeOperate
         If Err.Number <> 0 Then Err.Clear()
     End Sub
 
+    '図面一覧から付随するオブジェクトの一覧をセットする（この画面には付随する一覧がないので何もしない）
+    Private Sub SetGunListObjectData()
+    End Sub
+
     Private Sub gridGunList_AfterEdit(sender As Object, e As C1.Win.C1FlexGrid.RowColEventArgs) Handles gridGunList.AfterEdit
         On Error Resume Next
         ' Writes back only when the text differs from the StartEdit snapshot. The grid row is the

@@ -50,4 +50,24 @@ Partial Friend Class FormMakeOperate
     ''' </summary>
     Private mbInitializing As Boolean
 
+    Friend Enum genumShowMode As Integer
+        eNone
+        eStart
+        eInputStart
+        eInputStart2
+        eNormal
+        eInput
+        eInputAddStart
+        eInputAddStart2
+        eSetScale
+        eTemporaryScale
+    End Enum
+
+    Friend Enum genumShowGridMode As Integer
+        eNone
+        eMenseki
+        eGunList
+        eSetting
+    End Enum
+
 End Class

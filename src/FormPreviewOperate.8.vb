@@ -359,4 +359,42 @@ focusSetEnd:
         eEnd
     End Enum
 
+    '印刷状態のビット：gnPrintStatus* と同じ値
+    Private Enum emPrintStatus As Byte
+        TRIANGLE = 1
+        KOUJI = 2
+        SCALE = 4
+        HOUI = 8
+        WAKU = 16
+        TITLE = 64
+        HEN = 128
+    End Enum
+
+    'FormPreview.BranchOperation に渡すキー
+    Private Enum emBranchOperateEvent As Integer
+        OPERATE_PRINT = Keys.P
+        OPERATE_PAPER = Keys.Q
+        OPERATE_UNDO = Keys.Z
+    End Enum
+
+    'FormPreview.BranchOperation に渡す修飾キー
+    Private Enum emSetPointEvent As Integer
+        SET_NONE_LOCATION = 0
+        SET_OPERATE_PRINT = Keys.Control
+        SET_OPERATE_PREVIEW = Keys.Shift
+    End Enum
+
+    '総括表の３列目（HyouSoukatu.B）の行の種類
+    Private Enum genumHyouType As Integer
+        eKouji = 1
+        eType_Dakkai = 2
+        eSouKei = 3
+        eType_Space = 4
+    End Enum
+
+    '図面の HyoujiSettei のビット
+    Private Enum enumHyoujiSettei As Integer
+        page_center = 1
+    End Enum
+
 End Class

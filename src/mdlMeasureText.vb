@@ -53,7 +53,7 @@ Module mdlMeasureText
             Using g As Graphics = Graphics.FromImage(canvas)
                 g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
                 g.PageUnit = GraphicsUnit.Display
-                Dim stringFormat = New StringFormat(StringFormat.GenericDefault)
+                Dim stringFormat As StringFormat = New StringFormat(StringFormat.GenericDefault)
                 '文字列を描画するのに必要な大きさをMeasureStringメソッドで調べる
                 Dim sizeF As SizeF = g.MeasureString(s, fnt, 1000, stringFormat)
 
@@ -147,7 +147,7 @@ Module mdlMeasureText
                 End If
 
                 '格子に描画される文字列に適したサイズを取得
-                Dim stringFormat = New StringFormat(StringFormat.GenericDefault)
+                Dim stringFormat As StringFormat = New StringFormat(StringFormat.GenericDefault)
                 '文字列を描画するのに必要な大きさをMeasureStringメソッドで調べる
                 Dim sizeF As SizeF = g.MeasureString(s, fnt, 1000, stringFormat)
                 '文字列が実際に描画される大きさを取得する

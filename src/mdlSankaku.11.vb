@@ -135,16 +135,16 @@ Partial Module mdlSankaku
                             Dim nIndex As Integer
                             WakuXml.InputCount += 1
                             nIndex = WakuXml.InputCount - 1
-                            WakuXml.Input(nIndex).index = ThatsNullInt(pDT.Rows(i)("WakuIndex"))
-                            WakuXml.Input(nIndex).name = ThatsNull(pDT.Rows(i)("WakuName"))
-                            WakuXml.Input(nIndex).text = ThatsNull(pDT.Rows(i)("WakuText"))
-                            WakuXml.Input(nIndex).x1 = ThatsNullNum(pDT.Rows(i)("x1"))
-                            WakuXml.Input(nIndex).y1 = ThatsNullNum(pDT.Rows(i)("y1"))
-                            WakuXml.Input(nIndex).x2 = ThatsNullNum(pDT.Rows(i)("x2"))
-                            WakuXml.Input(nIndex).y2 = ThatsNullNum(pDT.Rows(i)("y2"))
-                            WakuXml.Input(nIndex).align = ThatsNullInt(pDT.Rows(i)("TextAlign"))
+                            WakuXml.InputData(nIndex).index = ThatsNullInt(pDT.Rows(i)("WakuIndex"))
+                            WakuXml.InputData(nIndex).name = ThatsNull(pDT.Rows(i)("WakuName"))
+                            WakuXml.InputData(nIndex).text = ThatsNull(pDT.Rows(i)("WakuText"))
+                            WakuXml.InputData(nIndex).x1 = ThatsNullNum(pDT.Rows(i)("x1"))
+                            WakuXml.InputData(nIndex).y1 = ThatsNullNum(pDT.Rows(i)("y1"))
+                            WakuXml.InputData(nIndex).x2 = ThatsNullNum(pDT.Rows(i)("x2"))
+                            WakuXml.InputData(nIndex).y2 = ThatsNullNum(pDT.Rows(i)("y2"))
+                            WakuXml.InputData(nIndex).align = ThatsNullInt(pDT.Rows(i)("TextAlign"))
 
-                            WakuXml.LoadInputValue(WakuXml.Input(nIndex))
+                            WakuXml.LoadInputValue(WakuXml.InputData(nIndex))
                         Case 1
                             Dim nIndex As Integer
                             WakuXml.TextCount += 1

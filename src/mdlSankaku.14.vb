@@ -7,7 +7,6 @@ Partial Module mdlSankaku
 	''' 180 / PI, about 57.2958. Dividing a degree value by it gives radians, as the preview and PDF
 	''' paths do.
 	''' </summary>
-	Friend Const wDegToRad As Double = 180 / PI
 
     ''' <summary>
     ''' Places labels for groups 1 to sankakuGunCount; errors are suppressed.
@@ -143,10 +142,9 @@ Partial Module mdlSankaku
 		If targetStaus.FontUnderline Then
 			fntSty1 = fntSty1 Or FontStyle.Underline
 		End If
-		' Disposed in the Finally block below, even if the loop fails.
+		' Disposed after the loop; On Error Resume Next carries on past a failing step.
 		Dim font1 As Font = New Font(targetStaus.FontName, fontSize, fntSty1)
 
-        Try
 
 		' Triangles of group g occupy indices sankakuCount(g) + 1 through sankakuCount(g + 1), so
 		' sankakuCount needs an entry at g + 1.
@@ -259,11 +257,9 @@ Partial Module mdlSankaku
                     Next geDir
                 End With
             Next LL1
-        Finally
             If font1 IsNot Nothing Then
                 font1.Dispose()
             End If
-        End Try
 
         If Err.Number Then Err.Clear()
     End Sub

@@ -15,19 +15,12 @@ Module mdlSankaku
 	Friend currentHen As Integer
 	
 	'探してね
-	Friend Const PD_COLLATE As Integer = 16
-	Friend Const PD_PRINTSETUP As Integer = 64
-	Friend Const PD_PRINTTOFILE As Integer = 32
 	
 	Friend gsSankakuNameKakko As String
 	Friend gsSankakuNameKakkoScreen As String
 	
-	Friend gnEditSankakuGunIndex As Integer
 	
-	Friend geSankakuBangouScreen As genumSankakuBangouDisplay '三角番号表示タイプ
-	Friend geSankakuBangouPrinter As genumSankakuBangouDisplay '三角番号    '印刷用
 	
-	Friend geShowForm As genumTargetForm
 	
 	''' <summary>
 	''' Builds the label for triangle number n. Preview and PDF use the printer style and brackets,

@@ -28,8 +28,6 @@ Partial Module mdlSankaku
 	
 	Public HyouKazu As Integer
 	'印刷データの型定数
-	Public Const PD_COLLATE As Integer = &H10 '番号打ち
-	Public Const PD_PRINTTOFILE As Integer = &H20 '削除
 	
 	' 図面計算補助
 	
@@ -448,7 +446,7 @@ Partial Module mdlSankaku
             s = GetXmlSettingStr(gsAppPath & "HeronZukei.xml", xmlId, "INPUT" & nInput.ToString)
             If s.Length > 0 Then
                 xmlFigureTarget.InputCount += 1
-                xmlFigureTarget.Input(xmlFigureTarget.InputCount - 1).Input(s, xmlFigureTarget.InputCount - 1)
+                xmlFigureTarget.InputData(xmlFigureTarget.InputCount - 1).Input(s, xmlFigureTarget.InputCount - 1)
             End If
         Next
 
@@ -491,7 +489,7 @@ Partial Module mdlSankaku
         Dim nInput, nText, nLine As Integer
         'Input出力
         For nInput = 0 To xmlFigureTarget.InputCount - 1
-            s = xmlFigureTarget.Input(nInput).Output
+            s = xmlFigureTarget.InputData(nInput).Output
             If s.Length > 0 Then
                 PutXmlSetting(gsAppPath & "HeronZukei.xml", xmlId, "INPUT" & (nInput + 1).ToString, s)
             End If

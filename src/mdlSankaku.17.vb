@@ -5,9 +5,7 @@ Imports System.IO
 Partial Module mdlSankaku
 
     '度数法⇔弧度法変換係数
-    Friend Const wDegToRad As Double = 180.0 / Math.PI
 
-    Friend Const PD_RETURNDC As Integer = 256
 
     '変数の宣言----------------------------------------------------
     '最大最小座標計算変数
@@ -410,6 +408,22 @@ Partial Module mdlSankaku
         ePrinter = 3
         ePdf = 4
         eElse = 5
+    End Enum
+
+    'sankakuCount の添字：図面１の末尾（三角形があれば１以上）
+    Friend Enum enumSankakuCountParts As Integer
+        eTotalCount = 2
+    End Enum
+
+    '印刷対象のビット（gnPrintStatusZumen と同じ）
+    Friend Enum genumPrintStatus As Integer
+        ePrintSankaku = 1
+    End Enum
+
+    'DrawPicHyou の Mode ビット：1 見出し、2 明細、4 合計、8 枠のみ、16 総括表
+    Friend Enum genumPrintHyouMode As Integer
+        ePrintTotal = 4
+        ePrintMidasi = &H10
     End Enum
 
 End Module

@@ -151,7 +151,7 @@ Partial Module mdlSankaku
             Next
             ' The summary table HyouSoukatu is stored under HyoId -1, so it cannot collide with
             ' regular tables, which use 1 to UBound(Hyou).
-            aStr = String.Join(",", {-1, -1, HyouSoukatu.Rows, 0, 0, 0, 0, 0})
+            aStr = String.Join(",", New Object() {-1, -1, HyouSoukatu.Rows, 0, 0, 0, 0, 0})
             clsDb.Execute("INSERT INTO HyoText(" & aFld & ")VALUES(" & aStr & ")")
             For j = 0 To HyouSoukatu.Rows - 1
                 aStr = -1 & "," & j.ToString & ",'" & Replace(HyouSoukatu.Item(j).Num, "'", "''") & "','" & Replace(HyouSoukatu.Item(j).A, "'", "''") & "','" & Replace(HyouSoukatu.Item(j).B, "'", "''") _
@@ -161,7 +161,7 @@ Partial Module mdlSankaku
 
             ' HyouKoujyo is stored under HyoId -2, with the same header-row and content-row
             ' layout.
-            aStr = String.Join(",", {-2, -1, HyouKoujyo.Rows, 0, 0, 0, 0, 0})
+            aStr = String.Join(",", New Object() {-2, -1, HyouKoujyo.Rows, 0, 0, 0, 0, 0})
             clsDb.Execute("INSERT INTO HyoText(" & aFld & ")VALUES(" & aStr & ")")
             For j = 0 To HyouKoujyo.Rows - 1
                 aStr = -2 & "," & j.ToString & ",'" & Replace(HyouKoujyo.Item(j).Num, "'", "''") & "','" & Replace(HyouKoujyo.Item(j).A, "'", "''") & "','" & Replace(HyouKoujyo.Item(j).B, "'", "''") _

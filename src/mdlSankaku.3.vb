@@ -8,9 +8,7 @@ Imports System.Data.SQLite
 Partial Module mdlSankaku
 
 
-    Friend Const PD_COLLATE As Integer = &H10
 
-    Friend Const PD_PRINTSETUP As Integer = &H40
 
 
     'MRUリスト対応ファイルバージョン

@@ -369,9 +369,6 @@ Partial Module mdlSankaku
                 .SLT(1) = 0
                 .SLT(2) = 0
 
-                .ShiteiKei(0) = 0
-                .ShiteiKei(1) = 0
-                .ShiteiKei(2) = 0
 
                 .SLY(0) = 0
                 .SLY(1) = 0

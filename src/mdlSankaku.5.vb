@@ -307,9 +307,6 @@ Partial Module mdlSankaku
             sk.SLT(0) = 0
             sk.SLT(1) = 0
             sk.SLT(2) = 0
-            sk.TLL(0) = 0
-            sk.TLL(1) = 0
-            sk.TLL(2) = 0
 
             sk.SLY(0) = 0
             sk.SLY(1) = 0

@@ -1,0 +1,147 @@
+Imports System.Threading
+
+''' <summary>
+''' Sets the program up as Main does after CheckDll (which stays in force and is not called):
+''' gsAppPath at the build output, ClassUndo, the real forms and InitAll, all on one UI thread
+''' that then runs the message loop. Tests run their steps on that thread through Run.
+''' Message boxes are answered by Answer and their texts are kept in Messages.
+''' </summary>
+Public Class AppFixture
+    Implements IDisposable
+
+    Public ReadOnly Messages As New List(Of String)
+    Private mAnswer As DialogResult = DialogResult.OK
+    Private ReadOnly mReady As New ManualResetEventSlim(False)
+    Private mError As Exception
+    Private mTimer As Windows.Forms.Timer
+
+    Public Sub New()
+        Dim t As New Thread(AddressOf UiMain)
+        t.SetApartmentState(ApartmentState.STA)
+        t.IsBackground = True
+        t.Start()
+        mReady.Wait()
+        If mError IsNot Nothing Then Throw New Exception("set-up failed", mError)
+    End Sub
+
+    Private Sub UiMain()
+        Try
+            gsAppPath = AddYenMark(Path.GetDirectoryName(New Uri(GetType(FormMain).Assembly.CodeBase).LocalPath))
+            gnRoundPosLine = 2
+            gnRoundMethodLine = 0
+            gnRoundPosArea = 2
+            gnRoundMethodArea = 0
+            gwLineWidthMM = 0.25D
+            gwLineWidth = Convert.ToDouble(gwLineWidthMM) / gwConvertPixelToMm
+            gbFormResized = True
+            gsSettingPath = gsAppPath & "HeronSetting.xml"
+            gsInitFontName = GetXmlSettingStrInit(gsSettingPath, "Paper", "FontNameAll", "ＭＳ 明朝")
+
+            clsUndo = New ClassUndo
+            clsUndo.DontMake = True
+            frmMain = New FormMain
+            frmSwitch = New FormSwitch
+            frmMakeOperate = New FormMakeOperate
+            frmMakeOperate.MdiParent = frmMain
+            frmMake = New FormMake
+            frmMake.MdiParent = frmMain
+            frmPreview = New FormPreview
+            frmPreviewOperate = New FormPreviewOperate
+            clsUndo.DontMake = False
+            InitAll()
+            viewSankakuRatio = 0.8
+
+            frmMain.SetBounds(0, 0, 1200, 850)
+            frmMain.Visible = True
+            frmMain.SetTitle()
+            gwDispHeight = frmMain.ClientSize.Height - SystemInformation.Border3DSize.Height * 2 - 1
+            gwDispWidth = frmMain.ClientSize.Width - SystemInformation.Border3DSize.Width * 2 - 1
+            frmSwitch.Visible = True
+            frmMake.Visible = True
+            frmMakeOperate.Visible = True
+            frmPreview.Visible = True
+            frmPreviewOperate.Visible = True
+            frmPreview.Visible = False
+            frmPreviewOperate.Visible = False
+            frmSwitch.SetBounds(0, 0, (gwDispWidth / 3 * 2), PD_PRINTTOFILE)
+            frmMake.SetBounds(0, frmSwitch.Height, (gwDispWidth / 3 * 2), gwDispHeight - frmSwitch.Height)
+            frmMakeOperate.SetBounds(frmMake.Width, 0, gwDispWidth - frmMake.Width, gwDispHeight)
+            frmPreview.SetBounds(0, frmSwitch.Height, (gwDispWidth / 3 * 2), gwDispHeight - frmSwitch.Height)
+            frmPreviewOperate.SetBounds(frmPreview.Width, 0, gwDispWidth - frmPreview.Width, gwDispHeight)
+            frmMakeOperate.gclsResizeObject.Resize(gnObjectSizePer)
+            gbFormResized = False
+            frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eStart)
+            CheckMaxPoint(0)
+            frmMake.RefreshForm()
+
+            mTimer = New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler mTimer.Tick, AddressOf AnswerMessageBoxes
+            mTimer.Start()
+        Catch ex As Exception
+            mError = ex
+        End Try
+        mReady.Set()
+        Application.Run()
+    End Sub
+
+    ''' <summary>Closes any message box with the answer set by Answer, keeping its text.</summary>
+    Private Sub AnswerMessageBoxes(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                Dim fld = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                SyncLock Messages
+                    Messages.Add(If(fld Is Nothing, f.Text, CStr(fld.GetValue(f))))
+                End SyncLock
+                f.DialogResult = mAnswer
+            End If
+        Next
+    End Sub
+
+    ''' <summary>The answer given to the next message boxes; clears the kept texts.</summary>
+    Public Sub Answer(result As DialogResult)
+        SyncLock Messages
+            Messages.Clear()
+        End SyncLock
+        mAnswer = result
+    End Sub
+
+    ''' <summary>A control of a form by its name (most are Private in the designers).</summary>
+    Public Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Public Sub Run(action As Action)
+        frmMain.Invoke(action)
+    End Sub
+
+    Public Function Run(Of T)(f As Func(Of T)) As T
+        Return CType(frmMain.Invoke(f), T)
+    End Function
+
+    ''' <summary>Starts a fresh untitled document on the drawing-input screen.</summary>
+    Public Sub NewDocument()
+        Run(Sub()
+                If geShowForm = genumTargetForm.ePreview Then frmPreview.ShowMakeForm()
+                gbEdited = False
+                InitAll()
+                frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eStart)
+                frmMain.SetTitle()
+            End Sub)
+        Answer(DialogResult.OK)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Try
+            Run(Sub()
+                    mTimer.Stop()
+                    clsUndo.Dispose()
+                End Sub)
+        Catch
+        End Try
+    End Sub
+End Class
+
+<CollectionDefinition("App")>
+Public Class AppCollection
+    Implements ICollectionFixture(Of AppFixture)
+End Class
