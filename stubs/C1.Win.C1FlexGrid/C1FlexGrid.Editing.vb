@@ -36,7 +36,7 @@ Namespace C1.Win.C1FlexGrid
             Set(value As Integer)
                 If value < -1 OrElse value >= _rows.Count Then Throw New ArgumentOutOfRangeException(NameOf(value), value, "Row index out of range.")
                 Dim c = _col
-                If value >= 0 AndAlso (c < _cols.Fixed OrElse c >= _cols.Count) AndAlso _cols.Count > _cols.Fixed Then c = _cols.Fixed
+                If value >= 0 AndAlso (c < _cols.Fixed OrElse c >= _cols.Count) Then c = NextShown(False, -1, 1, 1)
                 MoveCursor(value, c, True)
             End Set
         End Property
@@ -64,10 +64,12 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>
         ''' Moves the cursor. Nothing happens when it is already there. An open editor is
         ''' committed first; if validation refuses, a user move is abandoned and a move from
-        ''' code drops the edit. Then RowColChange, EnterCell, AfterRowColChange and SelChange.
+        ''' code drops the edit. Then RowColChange, EnterCell, AfterRowColChange and SelChange
+        ''' (no events between BeginInit and EndInit).
         ''' </summary>
         Private Function MoveCursor(row As Integer, col As Integer, fromCode As Boolean) As Boolean
             If row = _row AndAlso col = _col Then Return True
+            If _initializing Then _row = row : _col = col : Return True
             If _editor IsNot Nothing AndAlso Not FinishEdit() Then
                 If Not fromCode Then Return False
                 CancelEdit()
@@ -249,7 +251,7 @@ Namespace C1.Win.C1FlexGrid
             If sender IsNot _editor OrElse _committing OrElse Not IsHandleCreated Then Return
             BeginInvoke(New MethodInvoker(
                 Sub()
-                    If _editor IsNot Nothing AndAlso Not _committing AndAlso Not _editor.ContainsFocus AndAlso
+                    If Not IsDisposed AndAlso _editor IsNot Nothing AndAlso Not _committing AndAlso Not _editor.ContainsFocus AndAlso
                        Not (_comboBox IsNot Nothing AndAlso _editor Is _comboBox AndAlso _comboBox.DroppedDown) Then
                         FinishEdit()
                     End If
@@ -388,14 +390,14 @@ Namespace C1.Win.C1FlexGrid
             If BeginEdit(e.KeyChar.ToString(), False) Then e.Handled = True
         End Sub
 
-        ''' <summary>Commits any edit, moves the cursor to the clicked cell, then raises MouseDown.</summary>
+        ''' <summary>Commits any edit, moves the cursor to the left-clicked cell, then raises MouseDown.</summary>
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Dim hit = HitTest(e.Location)
             _mouseRow = hit.Row : _mouseCol = hit.Col
             Dim proceed = _editor Is Nothing OrElse FinishEdit()
             If proceed Then
                 If Not Focused Then Focus()
-                If hit.Row >= _rows.Fixed AndAlso hit.Col >= _cols.Fixed Then MoveCursor(hit.Row, hit.Col, False)
+                If e.Button = MouseButtons.Left AndAlso hit.Row >= _rows.Fixed AndAlso hit.Col >= _cols.Fixed Then MoveCursor(hit.Row, hit.Col, False)
             End If
             MyBase.OnMouseDown(e)
         End Sub

@@ -21,8 +21,16 @@ Namespace C1.Win.C1FlexGrid
         Private ReadOnly _cols As ColumnCollection
         Private ReadOnly _styles As CellStyleCollection
         Private ReadOnly _merged As CellRangeCollection
-        Private ReadOnly _vbar As New VScrollBar()
-        Private ReadOnly _hbar As New HScrollBar()
+        ' The scroll bars are private subclasses so that code walking a form's controls by exact
+        ' type name (to rescale them) leaves them to the grid's own layout.
+        Private NotInheritable Class GridVScrollBar
+            Inherits VScrollBar
+        End Class
+        Private NotInheritable Class GridHScrollBar
+            Inherits HScrollBar
+        End Class
+        Private ReadOnly _vbar As New GridVScrollBar()
+        Private ReadOnly _hbar As New GridHScrollBar()
         Private _row As Integer = -1, _col As Integer = -1
         Private _topRow, _leftCol As Integer
         Private _updating, _initializing, _syncingBars As Boolean
@@ -269,7 +277,7 @@ Namespace C1.Win.C1FlexGrid
             If _editor IsNot Nothing AndAlso _editRow >= index Then _editRow += delta
             Dim moved As New List(Of CellRange)
             For i = 0 To _merged.Count - 1
-                Dim cr = _merged(i)
+                Dim cr = _merged.Item(i)
                 If delta < 0 AndAlso cr.r1 <= index AndAlso cr.r2 >= index Then Continue For
                 If cr.r1 >= index Then cr = New CellRange(Me, cr.r1 + delta, cr.c1, cr.r2 + delta, cr.c2)
                 moved.Add(cr)
@@ -343,9 +351,9 @@ Namespace C1.Win.C1FlexGrid
                     If Not col.Visible OrElse col.Width = 0 Then Continue For
                     Dim w = 16
                     For r = 0 To _rows.Count - 1
-                        Dim text = CellText(r, c)
-                        If text.Length = 0 Then Continue For
                         Dim st = EffectiveStyle(r, c)
+                        Dim text = CellText(r, c, st)
+                        If text.Length = 0 Then Continue For
                         w = Math.Max(w, CInt(Math.Ceiling(g.MeasureString(text, st.Font).Width)) + 6)
                     Next
                     col.Width = w
@@ -596,7 +604,7 @@ Namespace C1.Win.C1FlexGrid
 
         ''' <summary>Scrolls so that a scrollable cell is wholly in view.</summary>
         Private Sub EnsureVisible(row As Integer, col As Integer)
-            If _updating OrElse _initializing Then Return
+            If _initializing Then Return
             Dim area = CellArea()
             If row >= _rows.Fixed AndAlso row < _rows.Count Then
                 Dim room = area.Height - SumSizes(True, 0, _rows.Fixed - 1)

@@ -95,13 +95,13 @@ Namespace C1.Win.C1FlexGrid
             _grid = grid
         End Sub
 
-        Public ReadOnly Property Count As Integer
+        Friend ReadOnly Property Count As Integer
             Get
                 Return _list.Count
             End Get
         End Property
 
-        Default Public ReadOnly Property Item(index As Integer) As CellRange
+        Friend ReadOnly Property Item(index As Integer) As CellRange
             Get
                 Return _list(index)
             End Get
@@ -135,14 +135,14 @@ Namespace C1.Win.C1FlexGrid
         Public ReadOnly Property Col As Integer
         ''' <summary>Set to True in StartEdit to stop the edit.</summary>
         Public Property Cancel As Boolean
-        Public Sub New(row As Integer, col As Integer)
+        Friend Sub New(row As Integer, col As Integer)
             Me.Row = row : Me.Col = col
         End Sub
     End Class
 
     Public Class ValidateEditEventArgs
         Inherits RowColEventArgs
-        Public Sub New(row As Integer, col As Integer)
+        Friend Sub New(row As Integer, col As Integer)
             MyBase.New(row, col)
         End Sub
     End Class
@@ -152,7 +152,7 @@ Namespace C1.Win.C1FlexGrid
         Public ReadOnly Property OldRange As CellRange
         Public ReadOnly Property NewRange As CellRange
         Public Property Cancel As Boolean
-        Public Sub New(oldRange As CellRange, newRange As CellRange)
+        Friend Sub New(oldRange As CellRange, newRange As CellRange)
             Me.OldRange = oldRange : Me.NewRange = newRange
         End Sub
     End Class
@@ -167,7 +167,7 @@ Namespace C1.Win.C1FlexGrid
         Public Property Handled As Boolean
         Private ReadOnly _grid As C1FlexGrid
 
-        Public Sub New(grid As C1FlexGrid, g As Graphics, bounds As Rectangle, row As Integer, col As Integer)
+        Friend Sub New(grid As C1FlexGrid, g As Graphics, bounds As Rectangle, row As Integer, col As Integer)
             _grid = grid : Graphics = g : Me.Bounds = bounds : Me.Row = row : Me.Col = col
         End Sub
 

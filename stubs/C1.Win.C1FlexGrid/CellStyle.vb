@@ -149,8 +149,8 @@ Namespace C1.Win.C1FlexGrid
         Public ReadOnly Property Normal As CellStyle
         Public ReadOnly Property Alternate As CellStyle
         Public ReadOnly Property Fixed As CellStyle
-        Public ReadOnly Property Highlight As CellStyle
-        Public ReadOnly Property Focus As CellStyle
+        Friend ReadOnly Property Highlight As CellStyle
+        Friend ReadOnly Property Focus As CellStyle
 
         Friend Sub New(owner As C1FlexGrid)
             _owner = owner

@@ -153,7 +153,6 @@ Namespace C1.Win.C1FlexGrid
     End Class
 
     Public Class RowCollection
-        Implements IEnumerable(Of Row)
         Private ReadOnly _grid As C1FlexGrid
         Friend ReadOnly List As New List(Of Row)
         Private _fixed As Integer = 1
@@ -199,14 +198,6 @@ Namespace C1.Win.C1FlexGrid
                 Return List(index)
             End Get
         End Property
-
-        Public Function GetEnumerator() As IEnumerator(Of Row) Implements IEnumerable(Of Row).GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
     End Class
 
     Public Class ColumnCollection
