@@ -193,13 +193,13 @@ Public Class ClassFileSaveDxf
         sw.Write("  9" & vbCrLf)
         sw.Write("$EXTMAX" & vbCrLf)
         sw.Write(" 10" & vbCrLf)
-        ' PaperSize is in hundredths of an inch; x takes its Height and y its Width, as for a
-        ' landscape page. "/ 1000 * 1000" leaves the value unchanged, so the extent is paper size
-        ' × gwConvertInchToMm × preview scale, the same product the entity writers use for the
-        ' page height.
-        sw.Write((frmPreview.prnSetup.PageSettings.PaperSize.Height * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)    'A3横  'A4 緯（m）
+        ' PaperSize is in hundredths of an inch; x takes the page's width and y its height in
+        ' its orientation. "/ 1000 * 1000" leaves the value unchanged, so the extent is paper
+        ' size × gwConvertInchToMm × preview scale, the same product the entity writers use for
+        ' the page height.
+        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Height, frmPreview.prnSetup.PageSettings.PaperSize.Width) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)    'A3横  'A4 緯（m）
         sw.Write(" 20" & vbCrLf)
-        sw.Write((frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)   'A3横  'A4 経（m）
+        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)   'A3横  'A4 経（m）
 
         sw.Write("  9" & vbCrLf)
         sw.Write("$LIMMIN" & vbCrLf)
@@ -433,7 +433,7 @@ Public Class ClassFileSaveDxf
     Private Sub SaveFileDxfSankaku(ByRef sw As StreamWriter)
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
 
@@ -469,7 +469,7 @@ Public Class ClassFileSaveDxf
 
             ' Page positions are multiplied by the preview scale, and y is flipped against
             ' npPrinterHeight so that larger page y values move down in the DXF. npPrinterHeight
-            ' comes from PaperSize.Width, the same side the header uses for the y extent.
+            ' is the page height, the same side the header uses for the y extent.
             CenterX = CSng(statusZumen(loopCount).X * mnPreviewScale)
             CenterY = CSng(npPrinterHeight - statusZumen(loopCount).Y * mnPreviewScale)
 
@@ -559,8 +559,8 @@ Public Class ClassFileSaveDxf
                     ' A nonzero SLL moves the label by SLL along the angle SLT plus the drawing
                     ' angle, so a moved label turns with the drawing.
                     If lSankaku.SLL(0) <> 0 Then
-                        newX1 = CSng(newX1 + Math.Cos(lSankaku.SLT(0) + ZumenAngle) * lSankaku.SLL(0) / henY3 * henX3)
-                        newY1 = CSng(newY1 + Math.Sin(lSankaku.SLT(0) + ZumenAngle) * lSankaku.SLL(0) / henY3 * henX3)
+                        newX1 = CSng(newX1 + Math.Cos(lSankaku.SLT(0) + ZumenAngle) * lSankaku.SLL(0) / henY3 * henX3 * 1000)
+                        newY1 = CSng(newY1 - Math.Sin(lSankaku.SLT(0) + ZumenAngle) * lSankaku.SLL(0) / henY3 * henX3 * 1000)
                     End If
 
                     lSankaku(0) = newX1
@@ -869,8 +869,6 @@ Public Class ClassFileSaveDxf
         ' callers lower points by one text height; group 50 is the rotation in degrees.
         sw.Write("  0" & vbCrLf)
         sw.Write("TEXT" & vbCrLf)
-        sw.Write("  5" & vbCrLf)
-        sw.Write("1" & vbCrLf)
         sw.Write("  8" & vbCrLf)
         sw.Write(layer & vbCrLf)                'layer名
         sw.Write(" 62" & vbCrLf)
@@ -895,7 +893,7 @@ Public Class ClassFileSaveDxf
     Private Sub SaveFileDxfHyou(ByRef sw As StreamWriter, ByVal HyouTarget As ClassHyou, ByVal Retusu As Integer, ByVal X As Single, ByVal Y As Single, ByVal HyouIndex As Integer)
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
         ' X and Y are divided by 1000 here, all sizes below are worked in those units, and every
@@ -1191,7 +1189,7 @@ Public Class ClassFileSaveDxf
         On Error GoTo L0
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
 
@@ -1258,13 +1256,16 @@ Public Class ClassFileSaveDxf
             Call SaveFileDxfText(sw, "4SCALE", 7, CozumenPoint(0).X * mnPreviewScale, npPrinterHeight - CozumenPoint(0).Y * mnPreviewScale, NowTextHeight, NowString, 0)
 
         Next
-        ' Each line item gives two or three points; a third point adds a second segment from the
-        ' second point, and any further points are ignored.
+        ' Each line item gives two to four points; a third and a fourth point each add a segment
+        ' from the point before.
         For Juni = 0 To ScaleXml.LineCount - 1
             Call ScaleXml.LineData(Juni).GetDrawLinePoint(CozumenPoint, statusEtc(1).X, statusEtc(1).Y, statusEtc(1).Angle / (180 / Math.PI) * -1)
             Call SaveFileDxfLine(sw, "4SCALE", "CONTINUOUS", 7, CozumenPoint(0).X * mnPreviewScale, npPrinterHeight - CozumenPoint(0).Y * mnPreviewScale, CozumenPoint(1).X * mnPreviewScale, npPrinterHeight - CozumenPoint(1).Y * mnPreviewScale)
             If CozumenPoint.Length > 2 Then
                 Call SaveFileDxfLine(sw, "4SCALE", "CONTINUOUS", 7, CozumenPoint(1).X * mnPreviewScale, npPrinterHeight - CozumenPoint(1).Y * mnPreviewScale, CozumenPoint(2).X * mnPreviewScale, npPrinterHeight - CozumenPoint(2).Y * mnPreviewScale)
+            End If
+            If CozumenPoint.Length > 3 Then
+                Call SaveFileDxfLine(sw, "4SCALE", "CONTINUOUS", 7, CozumenPoint(2).X * mnPreviewScale, npPrinterHeight - CozumenPoint(2).Y * mnPreviewScale, CozumenPoint(3).X * mnPreviewScale, npPrinterHeight - CozumenPoint(3).Y * mnPreviewScale)
             End If
         Next
 
@@ -1298,7 +1299,7 @@ L0:
         On Error GoTo L0
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
 
@@ -1361,6 +1362,9 @@ L0:
             If CozumenPoint.Length > 2 Then
                 Call SaveFileDxfLine(sw, "4HOUI", "CONTINUOUS", 7, CozumenPoint(1).X * mnPreviewScale, npPrinterHeight - CozumenPoint(1).Y * mnPreviewScale, CozumenPoint(2).X * mnPreviewScale, npPrinterHeight - CozumenPoint(2).Y * mnPreviewScale)
             End If
+            If CozumenPoint.Length > 3 Then
+                Call SaveFileDxfLine(sw, "4HOUI", "CONTINUOUS", 7, CozumenPoint(2).X * mnPreviewScale, npPrinterHeight - CozumenPoint(2).Y * mnPreviewScale, CozumenPoint(3).X * mnPreviewScale, npPrinterHeight - CozumenPoint(3).Y * mnPreviewScale)
+            End If
         Next
 
 L0:
@@ -1393,7 +1397,7 @@ L0:
         On Error GoTo L0
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
 
@@ -1492,6 +1496,9 @@ L0:
             If cDraw.Length > 2 Then
                 Call SaveFileDxfLine(sw, "3WAKU", "CONTINUOUS", 7, cDraw(1).X * mnPreviewScale, npPrinterHeight - cDraw(1).Y * mnPreviewScale, cDraw(2).X * mnPreviewScale, npPrinterHeight - cDraw(2).Y * mnPreviewScale)
             End If
+            If cDraw.Length > 3 Then
+                Call SaveFileDxfLine(sw, "3WAKU", "CONTINUOUS", 7, cDraw(2).X * mnPreviewScale, npPrinterHeight - cDraw(2).Y * mnPreviewScale, cDraw(3).X * mnPreviewScale, npPrinterHeight - cDraw(3).Y * mnPreviewScale)
+            End If
         Next Juni
 L0:
         If GraphicPen IsNot Nothing Then
@@ -1519,7 +1526,7 @@ L0:
     Private Sub SaveFileDxfTitle(ByRef sw As StreamWriter)
 
         'ｆrmPreviewサイズのA4サイズに描く為の縮尺（虚像）
-        Dim npPrinterHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
+        Dim npPrinterHeight As Integer = CInt(IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000)
 
         Dim mnPreviewScale As Double = CDbl(previewInputScale)
 
@@ -1564,12 +1571,13 @@ L0:
             GraphicBrush = New SolidBrush(ColorTranslator.FromOle(statusTitle(ddx).FontColor))
 
             ' Titles are numbered from 1, and each is placed at its page position, flipped like
-            ' every other part.
+            ' every other part, its baseline one text height below that position.
             TextX = statusTitle(ddx).X * mnPreviewScale
             TextY = npPrinterHeight - statusTitle(ddx).Y * mnPreviewScale
 
             TextTokijikan = statusTitle(ddx).Sonota
             lngTextY = GetTextHeightMM(TextTokijikan, TextFont) * CSng(previewInputScale) / 1000 * 1000
+            TextY = TextY - lngTextY
 
             Call SaveFileDxfText(sw, "2TITLE", 7, TextX, TextY, lngTextY, TextTokijikan, 0)
 
