@@ -12,6 +12,7 @@ Friend Class FormDialogVersion
     Private Const mlChunkSize As Integer = 1024
 
     Private msAppId As String
+    Private msUrl As String
     Private meMode As menumMode
     Private mtUpExe() As mtypUpExe
     Private mbSilentMode As Boolean
@@ -91,6 +92,7 @@ Friend Class FormDialogVersion
         On Error Resume Next
 
         msAppId = "kl2017"
+        msUrl = GetXmlSettingStrInit(gsSettingPath, "Update", "Url", "https://www.vendor.example")
 
         Me.Text = "バージョン情報"
 
@@ -310,7 +312,7 @@ Friend Class FormDialogVersion
         End If
 
         Dim sAppVer As String = ThatsNullNum(GetMyFileVersion(0)).ToString("00") & "." & ThatsNullNum(GetMyFileVersion(1)).ToString("00") & "." & ThatsNullNum(GetMyFileVersion(2)).ToString("00")
-        Dim sUrl As String = "https://www.vendor.example/cgi-bin/update.cgi?kind=updatelog&appid=" & Me.msAppId & "&appver=" & sAppVer
+        Dim sUrl As String = Me.msUrl & "/cgi-bin/update.cgi?kind=updatelog&appid=" & Me.msAppId & "&appver=" & sAppVer
 
         Try
             With CType(System.Net.WebRequest.Create(sUrl), System.Net.HttpWebRequest)
@@ -330,11 +332,11 @@ Friend Class FormDialogVersion
 
         Try
             Dim sPath As String = Me.GetUpdateFilePath(sName)
-            Dim sUrl As String = "https://www.vendor.example/cgi-bin/update.cgi?kind=updateexe&filename=" & sName
+            Dim sUrl As String = Me.msUrl & "/cgi-bin/update.cgi?kind=updateexe&filename=" & sName
 
             If mbTestMode = True Then
                 '更新確認の試験モード
-                sUrl = "https://www.vendor.example/cgi-bin/updatetest.cgi?kind=updateexe&filename=" & sName
+                sUrl = Me.msUrl & "/cgi-bin/updatetest.cgi?kind=updateexe&filename=" & sName
             End If
 
             Dim req As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(sUrl), System.Net.HttpWebRequest)
@@ -414,11 +416,11 @@ Friend Class FormDialogVersion
 
         Try
 
-            Dim sUrl As String = "https://www.vendor.example/cgi-bin/update.cgi?kind=updatelst"
+            Dim sUrl As String = Me.msUrl & "/cgi-bin/update.cgi?kind=updatelst"
 
             If mbTestMode = True Then
                 '更新確認の試験モード
-                sUrl = "https://www.vendor.example/cgi-bin/updatetest.cgi?kind=updatelst"
+                sUrl = Me.msUrl & "/cgi-bin/updatetest.cgi?kind=updatelst"
             End If
 
             Dim req As System.Net.HttpWebRequest = CType(System.Net.WebRequest.Create(sUrl), System.Net.HttpWebRequest)
