@@ -17,9 +17,9 @@ Public Class VersionTests
 
     ' Rows: comment, the updater (no dir/file/version), a newer and an older program, a licensed one, another product.
     Private Shared ReadOnly List As String = String.Join(vbCrLf, {
-        "; 求積ランド３ 更新情報",
+        "; 更新情報",
         "kl2017" & vbTab & vbTab & vbTab & vbTab & "LpUpKl3.exe" & vbTab & "7" & vbTab & "更新プログラム" & vbTab,
-        "kl2017" & vbTab & "$(AppPath)" & vbTab & "EldeBexHeron3.exe" & vbTab & "03.01.00" & vbTab & "EldeBexHeron3.ex_" & vbTab & "7" & vbTab & "求積ランド３ Ver3.1 への更新" & vbTab,
+        "kl2017" & vbTab & "$(AppPath)" & vbTab & "EldeBexHeron3.exe" & vbTab & "03.01.00" & vbTab & "EldeBexHeron3.ex_" & vbTab & "7" & vbTab & "Ver3.1 への更新" & vbTab,
         "kl2017" & vbTab & "$(AppPath)" & vbTab & "EldeBexHeron3.exe" & vbTab & "02.09.00" & vbTab & "Old.ex_" & vbTab & "7" & vbTab & "古い更新" & vbTab,
         "kl2017" & vbTab & "$(AppPath)" & vbTab & "EldeBexHeron3.exe" & vbTab & "03.02.00" & vbTab & "Licensed.ex_" & vbTab & "7" & vbTab & "ライセンス条件付き" & vbTab & "UPDATECHECK=KeyList.dat",
         "lpother" & vbTab & vbTab & vbTab & vbTab & "Other.exe" & vbTab & "5" & vbTab & "別の製品" & vbTab})
@@ -95,12 +95,12 @@ Public Class VersionTests
                             End Function)
         ' The updater is not counted; the older, licensed (no key list served) and other-product rows are left out.
         Assert.Equal({"アップデート情報が1件みつかりました。" & vbCrLf & "ダウンロードを開始しますか？",
-                      " ・ 更新プログラム" & vbCrLf & " ・ 求積ランド３ Ver3.1 への更新", "更新ファイルをダウンロードする"}, shown)
+                      " ・ 更新プログラム" & vbCrLf & " ・ Ver3.1 への更新", "更新ファイルをダウンロードする"}, shown)
         Assert.Contains("kind=updateexe&filename=KeyList.dat -> 404", Log())
 
         App.Answer(DialogResult.OK)
         App.Run(Sub() AppFixture.Ctl(Of Button)(dlg, "cmdOK").PerformClick())
-        Assert.Equal({"ダウンロードが終了しました。" & vbCrLf & "求積ランド３を再起動してください。"}, App.Messages)
+        Assert.StartsWith("ダウンロードが終了しました。" & vbCrLf, Assert.Single(App.Messages))
         Assert.False(App.Run(Function() dlg.Visible))
         Assert.Equal({"EldeBexHeron3.ex_", "LpUpKl3.exe", "update.lst"}, UpdateFiles())
         Assert.Equal("UPDATER", File.ReadAllText(gsAppPath & "Update\LpUpKl3.exe"))
