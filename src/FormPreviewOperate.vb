@@ -36,9 +36,9 @@ Partial Friend Class FormPreviewOperate
 
     ''' <summary>
     ''' This is Friend, so other types in the assembly can read or replace the resize helper. It is
-    ''' Nothing until something assigns it.
+    ''' created with the form.
     ''' </summary>
-    Friend gclsResizeObject As ClassResizeObject
+    Friend gclsResizeObject As ClassResizeObject = New ClassResizeObject()
     ''' <summary>
     ''' Declared without bounds, so the array is Nothing until it is created or resized. Reading an
     ''' element or its Length before then throws NullReferenceException.
@@ -59,12 +59,20 @@ Partial Friend Class FormPreviewOperate
     ''' <summary>
     ''' Same Byte range and overflow rule as mnInitializing.
     ''' </summary>
-    Private mnInitializingFlag1 As Byte
-    Private mnInitializingFlag2 As Byte
+    Private mnInitializingFlag1 As Byte = 1
+    Private mnInitializingFlag2 As Byte = 2
     ''' <summary>
     ''' This is Friend, so code elsewhere in the assembly can set it directly. It starts as False
     ''' for each new form instance.
     ''' </summary>
     Friend gbResetWakuList As Boolean
+
+    Public Sub New()
+        MyBase.New()
+        'この呼び出しは、Windows フォーム デザイナによって必要です。
+        InitializeComponent()
+        'フォームの親要素指定
+        MdiParent = frmMain
+    End Sub
 
 End Class
