@@ -93,6 +93,8 @@ Friend Class FormPreview
                             If bChanged = False Then
                                 With p
                                     .DocumentName = "求積ランド文書"
+                                    'Mono はプレビュー後の PrintController が残り印刷されないので、標準に戻す
+                                    .PrintController = New System.Drawing.Printing.StandardPrintController
                                     .Print()
                                 End With
                             End If
@@ -869,7 +871,7 @@ L0:
                     ' group is the fallback. With a single group the loop body never runs and j
                     ' stays 1.
                     For j = 1 To sankakuGunCount - 1
-                        If sankakuCount(j) < r And r < sankakuCount(j + 1) Then
+                        If sankakuCount(j) < r And r <= sankakuCount(j + 1) Then
                             Exit For
                         End If
                     Next
@@ -1054,7 +1056,7 @@ L0:
         End If
 
         'タイトル
-        For i = 1 To statusTitle.Count - 1
+        For i = 1 To titleCount
             If sngMinDistance > (statusTitle(i).X - wMX - wMargin) ^ 2 + (statusTitle(i).Y - wMY) ^ 2 Then
                 gnSelectObjectIndex = i
                 sngMinDistance = CType((statusTitle(i).X - wMX - wMargin) ^ 2 + (statusTitle(i).Y - wMY) ^ 2, Single)

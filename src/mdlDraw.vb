@@ -1096,12 +1096,14 @@ L2:
 
     Friend Sub DrawString(ByRef g As Graphics, ByRef fnt As Font, ByRef p As Brush, s As String, x1 As Double, y1 As Double)
         g.TextRenderingHint = TextRenderingHint.AntiAlias
-        g.DrawString(s, fnt, p, CSng(x1), CSng(y1))
+        'Mono は PageUnit がミリでも文字の位置をポイントで置くので、原点を移して (0, 0) に描く
+        g.TranslateTransform(CSng(x1), CSng(y1))
+        g.DrawString(s, fnt, p, 0, 0)
+        g.TranslateTransform(-CSng(x1), -CSng(y1))
     End Sub
 
     Friend Sub DrawStringPer(ByRef g As Graphics, ByRef fnt As Font, ByRef p As Brush, s As String, x1 As Double, y1 As Double, ZoomPer As Double)
-        g.TextRenderingHint = TextRenderingHint.AntiAlias
-        g.DrawString(s, fnt, p, CSng(x1 * ZoomPer), CSng(y1 * ZoomPer))
+        DrawString(g, fnt, p, s, x1 * ZoomPer, y1 * ZoomPer)
     End Sub
 
     ''' <summary>
@@ -1115,8 +1117,7 @@ L2:
         If fnt.Italic Then style = style Or FontStyle.Italic
         If fnt.Underline Then style = style Or FontStyle.Underline
         Using zoomFont As New Font(fnt.Name, fnt.Size * FontZoomPer, style)
-            g.TextRenderingHint = TextRenderingHint.AntiAlias
-            g.DrawString(s, zoomFont, p, CSng(x1 * ZoomPer), CSng(y1 * ZoomPer))
+            DrawString(g, zoomFont, p, s, x1 * ZoomPer, y1 * ZoomPer)
         End Using
     End Sub
 

@@ -460,7 +460,7 @@ Partial Friend Module mdlSankaku
         Dim nPaperKind As Integer = GetXmlSettingIntInit(gsSettingPath, "Paper", "PageKind", Printing.PaperKind.A3)
         Dim sizeValue As SizeF
         For Each pss As Printing.PaperSize In frmPreview.prnSetup.PrinterSettings.PaperSizes
-            If pss.Kind = nPaperKind Then
+            If pss.Kind = nPaperKind OrElse pss.PaperName = CType(nPaperKind, Printing.PaperKind).ToString Then
                 frmPreview.prnSetup.PageSettings.PaperSize = pss
                 Exit For
             End If
