@@ -57,6 +57,7 @@ Partial Class FormPreviewOperate
                 panelZumen.Visible = True
                 panelScaleValue.Visible = True
                 PanelFontNameAll.Visible = True
+                PanelBackgroundPic.Visible = True
                 radioSelecterZumen.Focus()
                 Me.Focus()
             Case genumShowMode.eZumenGun

@@ -205,7 +205,7 @@ EndRtn:
         If Err.Number Then Err.Clear()
     End Sub
 
-    Private Sub sliderAngle_Scroll(sender As Object, e As EventArgs) Handles sliderGunAngle.Scroll
+    Private Sub sliderAngle_Scroll(sender As Object, e As EventArgs) Handles sliderGunAngle.Scroll, sliderGunAngle.ValueChanged
         On Error Resume Next
 
         ' Scroll can fire without a value change. The check keeps extra undo entries out.
