@@ -235,6 +235,8 @@ Partial Friend Class FormPreviewOperate
             Next
 
             If i > listHoui.Items.Count - 1 Then
+                '既に先頭が選ばれていても選択イベントで設定を読み込む
+                listHoui.SelectedIndex = -1
                 listHoui.SelectedIndex = 0
             End If
         End If
@@ -270,6 +272,8 @@ Partial Friend Class FormPreviewOperate
             Next
 
             If i > listScale.Items.Count - 1 Then
+                '既に先頭が選ばれていても選択イベントで設定を読み込む
+                listScale.SelectedIndex = -1
                 listScale.SelectedIndex = 0
             End If
         End If
