@@ -110,6 +110,25 @@ Public Class AppFixture
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
+    ''' <summary>Polls done every 100 ms until it holds; throws after tries polls.</summary>
+    Public Shared Sub Wait(done As Func(Of Boolean), Optional tries As Integer = 200)
+        For i = 1 To tries
+            If done() Then Return
+            Thread.Sleep(100)
+        Next
+        Throw New TimeoutException()
+    End Sub
+
+    ''' <summary>The open form whose type name (or, for Mono's common dialogs, caption) is given, waited for.</summary>
+    Public Function Dialog(name As String) As Form
+        Dim f As Form = Nothing
+        Wait(Function()
+                 f = Run(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) (x.GetType().Name = name OrElse x.Text = name) AndAlso x.Visible))
+                 Return f IsNot Nothing
+             End Function)
+        Return f
+    End Function
+
     Public Sub Run(action As Action)
         frmMain.Invoke(action)
     End Sub

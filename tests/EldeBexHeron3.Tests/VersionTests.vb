@@ -42,7 +42,7 @@ Public Class VersionTests
                                                    End SyncLock
                                                End Sub
         mServer.BeginOutputReadLine()
-        Wait(Function() Log().Contains("listening on http://127.0.0.1:" & port & "/"))
+        AppFixture.Wait(Function() Log().Contains("listening on http://127.0.0.1:" & port & "/"))
         PutXmlSetting(gsSettingPath, "Update", "Url", "http://127.0.0.1:" & port)
     End Sub
 
@@ -52,24 +52,6 @@ Public Class VersionTests
         End SyncLock
     End Function
 
-    Private Shared Sub Wait(done As Func(Of Boolean))
-        For i = 1 To 200
-            If done() Then Return
-            Threading.Thread.Sleep(50)
-        Next
-        Throw New TimeoutException()
-    End Sub
-
-    ''' <summary>The open dialog of the given type, waited for on the UI thread.</summary>
-    Private Function Dialog(name As String) As Form
-        Dim f As Form = Nothing
-        Wait(Function()
-                 f = App.Run(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name = name AndAlso x.Visible))
-                 Return f IsNot Nothing
-             End Function)
-        Return f
-    End Function
-
     ''' <summary>Opens その他設定 as its handler does, then バージョン情報 from its button; both are modal.</summary>
     Private Function OpenVersion() As Form
         frmMain.BeginInvoke(New Action(Sub()
@@ -77,9 +59,9 @@ Public Class VersionTests
                                                f.ShowDialog(frmMakeOperate)
                                            End Using
                                        End Sub))
-        Dim setting = Dialog("FormDialogSetting")
+        Dim setting = App.Dialog("FormDialogSetting")
         frmMain.BeginInvoke(New Action(Sub() AppFixture.Ctl(Of Button)(setting, "cmdVersion").PerformClick()))
-        Return Dialog("FormDialogVersion")
+        Return App.Dialog("FormDialogVersion")
     End Function
 
     Private Function UpdateFiles() As String()
@@ -127,9 +109,9 @@ Public Class VersionTests
         mServer.Kill()
         mServer.WaitForExit()
         File.WriteAllText(gsAppPath & "Update\stale.txt", "x")
-        Dim setting = Dialog("FormDialogSetting")
+        Dim setting = App.Dialog("FormDialogSetting")
         frmMain.BeginInvoke(New Action(Sub() AppFixture.Ctl(Of Button)(setting, "cmdVersion").PerformClick()))
-        dlg = Dialog("FormDialogVersion")
+        dlg = App.Dialog("FormDialogVersion")
         Dim msg = App.Run(Function()
                               AppFixture.Ctl(Of Button)(dlg, "cmdOK").PerformClick()
                               Return AppFixture.Ctl(Of Label)(dlg, "lblMsg").Text
