@@ -77,6 +77,7 @@ Friend Class FormMake
                 ' Resetting to normal first puts the operate form in a known state before input
                 ' mode.
                 frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eNormal)
+                inputValue.Clear()
                 frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eInput)
 
 

@@ -463,6 +463,11 @@ Partial Friend Class FormMakeOperate
         ' Cancelling an added triangle returns to the drawing; cancelling the first one returns to
         ' the start screen.
         If geShowMode = genumShowMode.eInputAddStart Then
+            '入力中に書き換えた図面１の辺を元に戻す
+            henCount(2) = henCountBackup
+            For i As Integer = 0 To 3
+                henBackup(i).Clone(Hen(i))
+            Next
             ShowForm(genumShowMode.eNormal)
         Else
             ShowForm(genumShowMode.eStart)

@@ -90,6 +90,7 @@ Partial Friend Class FormMakeOperate
             inputValue.Clear()
             inputValue.Aka = ThatsNullNum(txtInputStartValueAka.Text)
             inputValue.Ao = ThatsNullNum(txtInputStartValueAo.Text)
+            inputValue.Comment1 = ThatsNull(txtInputStartValueOutline.Text)
             wAkaNum = inputValue.Aka
             wAoNum = inputValue.Ao
             currentHen = cnt
@@ -173,11 +174,11 @@ Partial Friend Class FormMakeOperate
                 t1.SelectionStart = 0
                 t1.SelectionLength = Len(t1.Text)
                 t1.Focus()
-                ' Bit 1 means not numeric, bits 4 and 8 together mean out of range, and bit 0x20
+                ' Bit 1 means not numeric, bit 4 or 8 means out of range, and bit 0x20
                 ' means more than 4 decimals. Any other bit falls back to the numeric message.
                 If (errNum And 1) = 1 Then
                     Me.lblInputSankakuValueNG.Text = lblText & "に数値を入力してください。"
-                ElseIf (errNum And &HC) = &HC Then
+                ElseIf (errNum And &HC) > 0 Then
                     Me.lblInputSankakuValueNG.Text = lblText & "に 0.0001～1000までの数値を入力してください。"
                 ElseIf (errNum And &H20) = &H20 Then
                     Me.lblInputSankakuValueNG.Text = lblText & "に小数点以下は4桁まで入力できます。"

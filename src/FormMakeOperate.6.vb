@@ -175,6 +175,7 @@ Partial Friend Class FormMakeOperate
             Case cIdxComment1
                 ' A name change needs no geometry rebuild, so the handler ends here.
                 Sankaku(ii).Comment1 = S_Now
+                clsUndo.MakeUndoData()
                 Exit Sub
 
             '赤と青
@@ -452,7 +453,7 @@ L1:
         Select Case gridMenseki.Col
             Case cIdxHenLength To cIdxAoLength
                 ' The messages give the accepted range as 0.0001 to 1000 with up to 4 decimals.
-                ' Bits are tested in order: 1 means not numeric, 4 and 8 together mean out of
+                ' Bits are tested in order: 1 means not numeric, 4 or 8 means out of
                 ' range, 32 means too many decimals, and any other nonzero value gets the generic
                 ' message.
                 flag = CheckInputValue(1000D, 0.0001D, 4, 4, 3, ThatsNull(gridMenseki.Editor.Text))
@@ -461,7 +462,7 @@ L1:
                     Me.gridMenseki.Editor.Text = msBeofreTextMenseki
                     ' Cancel keeps the editor open with the previous text put back.
                     e.Cancel = True
-                ElseIf (flag And 12) = 12 Then
+                ElseIf (flag And 12) > 0 Then
                     MsgBox("0.0001～1000までの数値を入力してください。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
                     Me.gridMenseki.Editor.Text = msBeofreTextMenseki
                     e.Cancel = True

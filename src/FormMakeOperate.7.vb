@@ -454,11 +454,112 @@ Partial Friend Class FormMakeOperate
                 End If
                 geShowGridMode = genumShowGridMode.eGunList
             Case genumShowGridMode.eSetting
+                SetSettingData()
                 panelMenseki.Visible = False
                 panelGunList.Visible = False
                 panelSetting.Visible = True
                 geShowGridMode = genumShowGridMode.eSetting
         End Select
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub SetSettingData()
+        '表示設定の各コントロールに現在の値をセットする（セット中はイベントで反映しない）
+        On Error Resume Next
+        mbInitializing = True
+        SetComboFontNameIndex(cboFontName, statusInput.FontName)
+        cboFontSize.Text = ThatsNull(statusInput.FontSize)
+        chkFontBold.Checked = statusInput.FontBold
+        chkFontItalic.Checked = statusInput.FontItalic
+        chkFontUnderLine.Checked = statusInput.FontUnderline
+        chkFontStrikeOut.Checked = statusInput.FontStrikethrough
+        SetClassConboIndex(cboZumenName, geSankakuBangouScreen)
+        cboZumenHen.SelectedIndex = geHenScreen
+        txtZumenKakko.Text = gsSankakuNameKakkoScreen
+        chkAutoZoom.Checked = gbInoutTriangleAutoZoom
+        mbInitializing = False
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub cboFont_Changed(sender As System.Object, e As System.EventArgs) Handles cboFontName.SelectedIndexChanged, cboFontSize.TextChanged, _
+            chkFontBold.CheckedChanged, chkFontItalic.CheckedChanged, chkFontStrikeOut.CheckedChanged, chkFontUnderLine.CheckedChanged
+        'フォント入力内容反映（フォント名・大きさ・太字・斜体・下線・取消し線）
+        On Error Resume Next
+        If mbInitializing = True Then Exit Sub
+        If cboFontName.SelectedIndex = -1 Then Exit Sub
+        statusInput.FontName = ThatsNull(cboFontName.Items(cboFontName.SelectedIndex))
+        statusInput.FontSize = ThatsNullNumSingle(cboFontSize.Text)
+        If statusInput.FontSize < 3 Then statusInput.FontSize = 3
+        statusInput.FontBold = chkFontBold.Checked
+        statusInput.FontItalic = chkFontItalic.Checked
+        statusInput.FontUnderline = chkFontUnderLine.Checked
+        statusInput.FontStrikethrough = chkFontStrikeOut.Checked
+        RefreshSettingData()
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub cboFontSize_Validating(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles cboFontSize.Validating
+        On Error Resume Next
+        If mbInitializing = False AndAlso ThatsNullNum(cboFontSize.Text) < 3 Then cboFontSize.Text = "3"
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub cboZumen_Changed(sender As System.Object, e As System.EventArgs) Handles cboZumenName.SelectedIndexChanged, cboZumenHen.SelectedIndexChanged, txtZumenKakko.TextChanged
+        '図面の書式（三角番号の表示・辺の表示・三角番号の括弧）
+        On Error Resume Next
+        If mbInitializing = True Then Exit Sub
+        If cboZumenName.SelectedIndex > -1 Then geSankakuBangouScreen = GetClassConboItemData(cboZumenName)
+        If cboZumenHen.SelectedIndex > -1 Then geHenScreen = cboZumenHen.SelectedIndex
+        '括弧は２文字まで
+        gsSankakuNameKakkoScreen = ThatsNull(txtZumenKakko.Text)
+        If gsSankakuNameKakkoScreen.Length > 2 Then gsSankakuNameKakkoScreen = gsSankakuNameKakkoScreen.Substring(0, 2)
+        RefreshSettingData()
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub RefreshSettingData()
+        '三角番号・辺の名前を付け直して面積表と図面を再描画する
+        TriangleNameTuke()
+        SetGridMenseki()
+        frmMake.RefreshForm()
+        clsUndo.MakeUndoData()
+    End Sub
+
+    Private Sub cmdSaveSetting_Click(sender As System.Object, e As System.EventArgs) Handles cmdSaveSettingFont.Click, cmdSaveSettingZumen.Click
+        On Error Resume Next
+        '設定ファイルに書き込み
+        If sender.Equals(cmdSaveSettingFont) Then
+            PutXmlSetting(gsSettingPath, "Zumen", "FontName", statusInput.FontName)
+            PutXmlSetting(gsSettingPath, "Zumen", "FontSize", statusInput.FontSize.ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "FontBold", If(statusInput.FontBold, 1, 0).ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "FontItalic", If(statusInput.FontItalic, 1, 0).ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "FontStrikethrough", If(statusInput.FontStrikethrough, 1, 0).ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "FontUnderline", If(statusInput.FontUnderline, 1, 0).ToString)
+        Else
+            PutXmlSetting(gsSettingPath, "Zumen", "ZumenName", CInt(geSankakuBangouScreen).ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "ZumenHen", CInt(geHenScreen).ToString)
+            PutXmlSetting(gsSettingPath, "Zumen", "ZumenKakko", gsSankakuNameKakkoScreen)
+        End If
+
+        MsgBox("図面入力画面の表示の初期値として設定を保存しました。" & vbCrLf & vbCrLf & "以後、この設定で起動します。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
+
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub cmdZoom_Click(sender As System.Object, e As System.EventArgs) Handles cmdZoomIn.Click, cmdZoomOut.Click
+        On Error Resume Next
+        If sender.Equals(cmdZoomIn) Then
+            frmMake.ZoomIn()
+        Else
+            frmMake.ZoomOut()
+        End If
+        If Err.Number <> 0 Then Err.Clear()
+    End Sub
+
+    Private Sub chkAutoZoom_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkAutoZoom.CheckedChanged
+        '三角入力後に全体表示するか
+        On Error Resume Next
+        gbInoutTriangleAutoZoom = chkAutoZoom.Checked
         If Err.Number <> 0 Then Err.Clear()
     End Sub
 

@@ -68,13 +68,13 @@ Module mdlSankaku
 			Case genumSankakuBangouDisplay.eHiragana
 				Select Case n
 					Case 0 To 44
-						' Chr of values above 127 depends on the system ANSI code page, so these
-						' kana cases rely on it.
-						BangouString = StrConv(StrConv(Chr(n + 176), VbStrConv.Wide), VbStrConv.Hiragana)
+						' Half-width kana by code (U+FF70 + n is what Chr(n + 176) gives under the
+						' Japanese code page), so the labels do not depend on the system code page.
+						BangouString = StrConv(StrConv(ChrW(n + &HFF70), VbStrConv.Wide), VbStrConv.Hiragana)
 					Case 45
-						BangouString = StrConv(StrConv(Chr(166), VbStrConv.Wide), VbStrConv.Hiragana)
+						BangouString = StrConv(StrConv(ChrW(&HFF66), VbStrConv.Wide), VbStrConv.Hiragana)
 					Case 46
-						BangouString = StrConv(StrConv(Chr(221), VbStrConv.Wide), VbStrConv.Hiragana)
+						BangouString = StrConv(StrConv(ChrW(&HFF9D), VbStrConv.Wide), VbStrConv.Hiragana)
 					Case Else
 						' Past 46, numbering restarts at 1, so 47 gives "1".
 						BangouString = Str(n - 46)
@@ -82,11 +82,11 @@ Module mdlSankaku
 			Case genumSankakuBangouDisplay.eKatakana
 				Select Case n
 					Case 0 To 44
-						BangouString = Chr(n + 176)
+						BangouString = ChrW(n + &HFF70)
 					Case 45
-						BangouString = Chr(166)
+						BangouString = ChrW(&HFF66)
 					Case 46
-						BangouString = Chr(221)
+						BangouString = ChrW(&HFF9D)
 					Case Else
 						BangouString = Str(n - 46)
 				End Select
