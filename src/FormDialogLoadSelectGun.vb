@@ -39,6 +39,7 @@ Public Class FormDialogLoadSelectGun
                 GridGunList(GridGunList.Rows.Count - 1, 1) = pair.Key
                 GridGunList(GridGunList.Rows.Count - 1, 2) = pair.Value
             Next
+            GridGunList.Row = GridGunList.Rows.Fixed
         End If
 
         If Err.Number <> 0 Then Err.Clear()

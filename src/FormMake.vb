@@ -923,8 +923,6 @@ ErrorHandler:
             MsgBox("三角形を作成もしくは読込してください。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
         Else
             mdlSankaku.FileSave()
-            ' The edited flag is cleared once the save has run.
-            gbEdited = False
 
             If Err.Number Then
                 Err.Clear()

@@ -186,8 +186,9 @@ Partial Friend Class FormMakeOperate
     Private Sub FormMakeOperate_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         Dim i As Integer
-        ' Releases only when no other handler has cancelled the close.
-        If e.Cancel = False Then
+        ' Releases only when no other handler has cancelled the close, and not while the main
+        ' window still asks before closing (it closes this form itself on Yes).
+        If e.Cancel = False AndAlso e.CloseReason <> CloseReason.MdiFormClosing Then
             For i = 0 To clsTextBoxNumeric.Length - 1
                 If clsTextBoxNumeric(i) Is Nothing = False Then
                     clsTextBoxNumeric(i) = Nothing

@@ -682,9 +682,6 @@ Partial Friend Class FormPreviewOperate
 
         Call FileSave()
 
-        ' Marks the document as saved after FileSave returns.
-        gbEdited = False
-
         If Err.Number Then Err.Clear()
     End Sub
 End Class

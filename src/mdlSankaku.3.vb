@@ -55,8 +55,6 @@ Partial Module mdlSankaku
 
                 If openFileDlg.ShowDialog() = DialogResult.OK Then
                     sFullPath = openFileDlg.FileName
-                    sankakuFile(sankakuGunCount + 1).NowFilePath = IO.Path.GetDirectoryName(sFullPath)
-                    sankakuFile(sankakuGunCount + 1).NowFileName = IO.Path.GetFileName(sFullPath)
                 Else
                     Return False
                 End If
@@ -167,11 +165,20 @@ Partial Module mdlSankaku
         ' Only the first 7 characters are compared, so every "Heron_Vnnn" header is accepted here.
         ' The number is taken from the last 3 characters, e.g. "Heron_V105" gives 105.
         If Strings.Left(FileVersion, 7) = Strings.Left(gsFileVersion, 7) Then
+            nFileVersion = ThatsNullInt(Strings.Right(FileVersion, 3))    '現在のFileVersionを取得
+
+            '一応値チェック 新しすぎるバージョンの図面だったら読み込めない
+            If nFileVersion > ThatsNullInt(Strings.Right(gsFileVersion, 3)) Then
+                'MsgBox置換 2020/11/10
+                MsgBox("このファイルは新しいバージョンで書かれているため、読み込めません。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
+                ' Jumping past "FileLoad = True" makes the function return False.
+                GoTo FileLoadEnd
+            End If
+
             '図面の初期化は判別式ではなく別途、その直前でしておく
             If sankakuGunCount = 0 Then InitAll() : bNewFile = True
             sankakuGunCount += 1
-            ' Grows sankakuFile so the slot after the current drawing exists. The open dialog
-            ' writes the next file's path into that slot before the count is raised.
+            ' Grows sankakuFile so the slot after the current drawing exists.
             If sankakuFile.Length - 1 < sankakuGunCount + 1 Then ReDim Preserve sankakuFile(sankakuGunCount + 1)
 
 
@@ -184,16 +191,6 @@ Partial Module mdlSankaku
             ' The real folder and file name are recorded here, not the temporary copy.
             sankakuFile(sankakuGunCount).NowFilePath = AddYenMark(IO.Path.GetDirectoryName(sNewFullPath))
             sankakuFile(sankakuGunCount).NowFileName = IO.Path.GetFileName(sNewFullPath)
-
-            nFileVersion = ThatsNullInt(Strings.Right(FileVersion, 3))    '現在のFileVersionを取得
-
-            '一応値チェック 新しすぎるバージョンの図面だったら読み込めない
-            If nFileVersion > ThatsNullInt(Strings.Right(gsFileVersion, 3)) Then
-                'MsgBox置換 2020/11/10
-                MsgBox("このファイルは新しいバージョンで書かれているため、読み込めません。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
-                ' Jumping past "FileLoad = True" makes the function return False.
-                GoTo FileLoadEnd
-            End If
 
             'Version200専用形式
             If nFileVersion >= 200 Then
@@ -251,12 +248,11 @@ Partial Module mdlSankaku
             nFileVersion = 100
 
         Else
-            If bChildData Then
+            If bChildData OrElse sNewFullPath <> gsAppPath & "H_H_File.heh" Then
                 'MsgBox置換 2020/11/10
                 MsgBox("求積ランドのファイルではありません。確認してください。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
-            Else
-                GoTo FileLoadEnd
             End If
+            GoTo FileLoadEnd
         End If
 
         ' Point mode is switched to line mode after a load.

@@ -299,6 +299,8 @@ Partial Friend Module mdlSankaku
                 ' If loading fails, or the file does not exist, the start screen is shown instead.
                 If FileLoad(FirstFilePath, False, True, False) = True Then
                     frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eNormal)
+                    clsUndo.MakeUndoData()
+                    gbEdited = False
                 Else
                     frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eStart)
                 End If
@@ -615,6 +617,7 @@ Partial Friend Module mdlSankaku
         End If
         File.Copy(sTempFile, sFileNew)
         Call frmMain.SetTitle()
+        gbEdited = False
 ' Reached on success as well. Err.Number is then 0, so only the temporary-file cleanup below runs.
 ErrorHandler:
         If Err().Number <> 0 Then

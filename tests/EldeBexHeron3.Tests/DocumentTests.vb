@@ -1,0 +1,270 @@
+Imports System.Reflection
+Imports C1.Win.C1FlexGrid
+
+''' <summary>
+''' Document jobs through their buttons: new, open (.he2 and the older .hel), add from file, save,
+''' undo and exit. The modal dialogs are answered from a timer on the UI thread.
+''' </summary>
+<Collection("App")>
+Public Class DocumentTests
+    Private ReadOnly App As AppFixture
+    Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "heron-doc-" & Guid.NewGuid().ToString("N"))
+    Private Shared ReadOnly FileDialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
+
+    Public Sub New(app As AppFixture)
+        Me.App = app
+        Directory.CreateDirectory(mDir)
+    End Sub
+
+    Private Shared Function Op(Of T As Control)(name As String) As T
+        Return AppFixture.Ctl(Of T)(frmMakeOperate, name)
+    End Function
+
+    Private Shared Function Field(o As Object, t As Type, name As String) As Object
+        Return t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+    End Function
+
+    ''' <summary>Clicks a button of the drawing-input panel, handing the first dialog of type dialogType to answer.</summary>
+    Private Sub Click(name As String, Optional dialogType As Type = Nothing, Optional answer As Action(Of Form) = Nothing)
+        App.Run(Sub()
+                    If answer IsNot Nothing Then
+                        Dim tm As New Windows.Forms.Timer With {.Interval = 100}
+                        AddHandler tm.Tick, Sub()
+                                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso dialogType.IsInstanceOfType(x))
+                                                If f Is Nothing Then Exit Sub
+                                                tm.Stop()
+                                                answer(f)
+                                            End Sub
+                        tm.Start()
+                    End If
+                    Op(Of Button)(name).PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>Clicks a button whose file dialog is answered with sPath (Save/Open), or cancelled when sPath is Nothing.</summary>
+    Private Sub ClickWithFile(name As String, sPath As String)
+        Click(name, FileDialogForm,
+              Sub(f)
+                  Dim dlg = Field(f, FileDialogForm, "owner")
+                  If sPath IsNot Nothing Then CType(Field(dlg, GetType(FileDialog), "fileNameComboBox"), ComboBox).Text = sPath
+                  CType(Field(dlg, GetType(FileDialog), If(sPath Is Nothing, "cancelButton", "openSaveButton")), Button).PerformClick()
+              End Sub)
+    End Sub
+
+    ''' <summary>A new document whose first triangle is entered on the start panel (red side up).</summary>
+    Private Sub StartDrawing(sTeihen As String, sAka As String, sAo As String)
+        App.NewDocument()
+        App.Run(Sub()
+                    Op(Of Button)("cmd3ButtonA").PerformClick()
+                    Op(Of TextBox)("txtInputStartValueTeihen").Text = sTeihen
+                    Op(Of TextBox)("txtInputStartValueAka").Text = sAka
+                    Op(Of TextBox)("txtInputStartValueAo").Text = sAo
+                    Op(Of Button)("cmdInputStartValueOK").PerformClick()
+                    Op(Of Button)("cmdInputStartValueRed").PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>Two triangles through the input panel: 10/8/6, then 7/5 on its last side, 摘要 "Tom's yard".</summary>
+    Private Sub MakeTwoTriangles()
+        StartDrawing("10", "8", "6")
+        App.Run(Sub()
+                    frmMake.BranchOperation(Keys.Enter, 0)
+                    Op(Of TextBox)("txtAka").Text = "7"
+                    Op(Of TextBox)("txtAo").Text = "5"
+                    Op(Of TextBox)("txtOutline").Text = "Tom's yard"
+                    Op(Of Button)("cmdInputSankakuValueOK").PerformClick()
+                End Sub)
+    End Sub
+
+    ''' <summary>The area table on screen: No., three sides, area and 摘要 per triangle, then the total.</summary>
+    Private Function AreaTable() As String
+        Return App.Run(Function()
+                           Dim g = Op(Of C1FlexGrid)("gridMenseki")
+                           Dim rows = Enumerable.Range(1, g.Rows.Count - 2).Select(Function(r) String.Join("|", Enumerable.Range(0, 6).Select(Function(c) ThatsNull(g(r, c)))))
+                           Return String.Join(";", rows) & ";" & ThatsNull(g(g.Rows.Count - 1, 0)) & "|" & ThatsNull(g(g.Rows.Count - 1, 4))
+                       End Function)
+    End Function
+
+    Private Const TwoTriangles As String = "(1)|10.00|8.00|6.00|24.00|;(2)|6.00|7.00|5.00|14.70|Tom's yard;総面積(㎡)|38.70"
+
+    <Fact>
+    Public Sub NewAsksWhileThereAreTrianglesThenClearsToAnUntitledDocument()
+        MakeTwoTriangles()
+        App.Answer(DialogResult.No)
+        Click("cmdFunctionFileNew")
+        Assert.Equal({"編集中の図面を破棄して、新しい図面ファイルを作成します。" & vbCrLf & vbCrLf & "よろしいですか？"}, App.Messages)
+        Assert.Equal(TwoTriangles, AreaTable())
+
+        App.Answer(DialogResult.Yes)
+        Click("cmdFunctionFileNew")
+        Dim state = App.Run(Function() New String() {sankakuCount(2) & " " & sankakuGunCount, Op(Of Control)("txtInputStartValueTeihen").Visible.ToString, Left(sankakuFile(1).NowFileName, 2), frmMain.Text})
+        Assert.Equal({"0 0", "True", "無題", "求積ランド３　[無題]"}, state)
+    End Sub
+
+    <Fact>
+    Public Sub SavedDocumentOpensAgainWithTheSameSidesAreasAndTexts()
+        MakeTwoTriangles()
+        ' The title and the deduction row as the print-layout screen keeps them.
+        App.Run(Sub()
+                    statusTitle(1).Sonota = "O'Neil plot"
+                    HyouKoujyo.Rows = 1
+                    HyouKoujyo.Item(0).Num = "控除"
+                    HyouKoujyo.Item(0).A = "長方形(2×3)"
+                    HyouKoujyo.Item(0).B = "1"
+                    HyouKoujyo.Item(0).C = "6"
+                    HyouKoujyo.Item(0).Total = "6.00"
+                End Sub)
+        Dim layout = Function() App.Run(Function() String.Join(",", New Object() {gePrintStatus, previewInputScale, statusZumen(1).X, statusZumen(1).Y,
+                                                                                 statusHyou(1).X, statusTitle(1).X, statusTitle(1).Y, frmPreview.prnSetup.PageSettings.PaperSize.Width}))
+        Dim laidOut = layout()
+        Dim sFile = Path.Combine(mDir, "plot.he2")
+        ClickWithFile("cmdFunctionFileSave", sFile)
+        Assert.True(File.Exists(sFile))
+        Assert.Equal({"False", "求積ランド３　[" & mDir & "\plot.he2]"}, App.Run(Function() New String() {gbEdited.ToString, frmMain.Text}))
+
+        App.NewDocument()
+        ClickWithFile("cmd3ButtonB", sFile)
+        Assert.Equal(TwoTriangles, AreaTable())
+        Assert.Equal(laidOut, layout())
+        Dim texts = App.Run(Function() New String() {titleCount.ToString, statusTitle(1).Sonota, HyouKoujyo.Rows.ToString,
+                                                     HyouKoujyo.Item(0).A & "=" & HyouKoujyo.Item(0).Total, gbEdited.ToString, frmMain.Text})
+        Assert.Equal({"1", "O'Neil plot", "1", "長方形(2×3)=6.00", "False", "求積ランド３　[" & mDir & "\plot.he2]"}, texts)
+    End Sub
+
+    <Fact>
+    Public Sub OlderHelFileOpensWithItsTrianglesAndTitle()
+        ' Version 100 layout (FileLoadVer100): counts, 8 header fields, 6 text records of 12
+        ' fields, 24 skipped fields, the titles, the triangles and the sides.
+        Dim rec = "0,0,""S"",#FALSE#,0,#FALSE#,"""",9,#FALSE#,#FALSE#,0,0" & vbCrLf
+        Dim sFile = Path.Combine(mDir, "old.hel")
+        File.WriteAllText(sFile, """Heron_V100""" & vbCrLf & "2,4,1" & vbCrLf & "0,0,0,0,0,0,0,0" & vbCrLf &
+                          String.Concat(Enumerable.Repeat(rec, 6)) & String.Join(",", Enumerable.Repeat("0", 24)) & vbCrLf &
+                          "0,0,""Old title"",#FALSE#,0,#FALSE#,"""",12,#FALSE#,#FALSE#,0,0" & vbCrLf &
+                          """(1)"",0,0,10,0,3.6,4.8,"""","""",1,0,0" & vbCrLf &
+                          """(2)"",0,0,3.6,4.8,-3.319184,3.739388,""Tom's yard"","""",1,0,0" & vbCrLf &
+                          "0,0,-3.319184,3.739388,1,0,0,0,0,0,0,0" & vbCrLf & "-3.319184,3.739388,3.6,4.8,1,0,0,0,0,0,0,0" & vbCrLf &
+                          "3.6,4.8,10,0,2,0,0,0,0,0,0,0" & vbCrLf & "10,0,0,0,1,0,0,0,0,0,0,0" & vbCrLf)
+        App.NewDocument()
+        ClickWithFile("cmd3ButtonB", sFile)
+        Assert.Equal({"表の設定が保存されていないバージョンです。"}, App.Messages)
+        Assert.Equal(TwoTriangles, AreaTable())
+        Assert.Equal("Old title", App.Run(Function() statusTitle(1).Sonota))
+    End Sub
+
+    <Fact>
+    Public Sub UndoAfterAnEditGivesBackTheEarlierDrawing()
+        MakeTwoTriangles()
+        Click("cmdFunctionUndo")
+        Assert.Equal("(1)|10.00|8.00|6.00|24.00|;総面積(㎡)|24.00", AreaTable())
+        ' A new triangle on the same side, then Ctrl+Z on the drawing.
+        App.Run(Sub()
+                    frmMake.BranchOperation(Keys.Enter, 0)
+                    Op(Of TextBox)("txtAka").Text = "7"
+                    Op(Of TextBox)("txtAo").Text = "5"
+                    Op(Of Button)("cmdInputSankakuValueOK").PerformClick()
+                End Sub)
+        Assert.Equal("(1)|10.00|8.00|6.00|24.00|;(2)|6.00|7.00|5.00|14.70|;総面積(㎡)|38.70", AreaTable())
+        App.Run(Sub() frmMake.ProcPreviewKeyDown(New PreviewKeyDownEventArgs(Keys.Control Or Keys.Z)))
+        Assert.Equal("(1)|10.00|8.00|6.00|24.00|;総面積(㎡)|24.00", AreaTable())
+    End Sub
+
+    <Fact>
+    Public Sub FilesThatAreNotDocumentsAreRefusedAndTheDrawingStays()
+        MakeTwoTriangles()
+        Dim sDoc = Path.Combine(mDir, "doc.he2")
+        ClickWithFile("cmdFunctionFileSave", sDoc)
+        Dim sNewer = Path.Combine(mDir, "newer.he2")
+        File.Copy(sDoc, sNewer)
+        Dim db As New ClassHandleDatabase With {.ConnectionPath = sNewer}
+        db.Execute("UPDATE Setting SET DataString='Heron_V300' WHERE SettingName='FileVersion'")
+        db.ConnectionDispose()
+        Dim sText = Path.Combine(mDir, "text.he2")
+        File.WriteAllText(sText, "not a document")
+        Dim before = App.Run(Function() sankakuFile(1).NowFileName & " " & statusZumen(1).X)
+
+        App.Answer(DialogResult.Yes)
+        ClickWithFile("cmdFunctionFileLoad", sText)
+        Assert.Equal({"求積ランドのファイルではありません。確認してください。"}, App.Messages)
+        App.Answer(DialogResult.Yes)
+        ClickWithFile("cmdFunctionFileLoad", sNewer)
+        Assert.Equal({"このファイルは新しいバージョンで書かれているため、読み込めません。"}, App.Messages)
+        App.Answer(DialogResult.OK)
+        App.Run(Sub() Op(Of RadioButton)("radioSelecterGunList").Checked = True)
+        ClickWithFile("cmdSankakuAddFile", sText)
+        Assert.Equal({"求積ランドのファイルではありません。確認してください。"}, App.Messages)
+
+        Assert.Equal(TwoTriangles, AreaTable())
+        Assert.Equal(before & " 1", App.Run(Function() sankakuFile(1).NowFileName & " " & statusZumen(1).X & " " & sankakuGunCount))
+    End Sub
+
+    <Fact>
+    Public Sub AddFromFileAddsTheChosenDrawingOrItsDeductions()
+        MakeTwoTriangles()
+        App.Run(Sub()
+                    HyouKoujyo.Rows = 1
+                    HyouKoujyo.Item(0).A = "長方形(2×3)"
+                End Sub)
+        Dim sFile = Path.Combine(mDir, "lot.he2")
+        ClickWithFile("cmdFunctionFileSave", sFile)
+        StartDrawing("3", "4", "5")
+        App.Run(Sub() Op(Of RadioButton)("radioSelecterGunList").Checked = True)
+
+        ' OK on the list as it opens adds its first drawing.
+        Dim listed As New List(Of String)
+        For Each row In {0, 2}
+            Dim r = row
+            listed.Clear()
+            Click("cmdSankakuAddFile", FileDialogForm,
+                  Sub(f)
+                      Dim dlg = Field(f, FileDialogForm, "owner")
+                      CType(Field(dlg, GetType(FileDialog), "fileNameComboBox"), ComboBox).Text = sFile
+                      Dim tm As New Windows.Forms.Timer With {.Interval = 100}
+                      AddHandler tm.Tick, Sub()
+                                              Dim sel = Application.OpenForms.OfType(Of FormDialogLoadSelectGun).FirstOrDefault(Function(x) x.Visible)
+                                              If sel Is Nothing Then Exit Sub
+                                              tm.Stop()
+                                              Dim g = AppFixture.Ctl(Of C1FlexGrid)(sel, "GridGunList")
+                                              For i = 1 To g.Rows.Count - 1
+                                                  listed.Add(ThatsNull(g(i, 2)))
+                                              Next
+                                              If r > 0 Then g.Row = r
+                                              AppFixture.Ctl(Of Button)(sel, "ButtonOK").PerformClick()
+                                          End Sub
+                      tm.Start()
+                      CType(Field(dlg, GetType(FileDialog), "openSaveButton"), Button).PerformClick()
+                  End Sub)
+            Assert.Equal({"lot", "（控除項目：1行）"}, listed)
+        Next
+
+        Dim state = App.Run(Function()
+                                Dim g = Op(Of C1FlexGrid)("gridGunList")
+                                Return New String() {sankakuGunCount.ToString, String.Join(",", sankakuCount), ThatsNull(g(2, 0)) & "|" & ThatsNull(g(2, 2)) & "|" & ThatsNull(g(2, 3)),
+                                                     HyouKoujyo.Rows.ToString, HyouKoujyo.Item(0).A}
+                            End Function)
+        Assert.Equal({"2", "0,0,1,3", "lot.he2|38.70|2", "1", "長方形(2×3)"}, state)
+    End Sub
+
+    <Fact>
+    Public Sub ExitAsksFirstAndKeepsEverythingOnNo()
+        App.NewDocument()
+        App.Answer(DialogResult.No)
+        Click("cmd3ButtonC")
+        Assert.Equal({"「求積ランド｣を終了しますか？"}, App.Messages)
+
+        ' A cancelled save leaves the drawing marked as edited.
+        MakeTwoTriangles()
+        ClickWithFile("cmdFunctionFileSave", Nothing)
+        App.Answer(DialogResult.No)
+        App.Run(Sub() frmMain.Close())
+        Assert.Equal({"編集中の図面を破棄して、「求積ランド｣を終了します。よろしいですか？"}, App.Messages)
+        Assert.True(App.Run(Function() frmMain.Visible AndAlso frmMakeOperate.Visible))
+        Assert.Equal(TwoTriangles, AreaTable())
+        ' The input panel still follows the object-size setting.
+        Dim size = Function(per As Integer) App.Run(Function()
+                                                        frmMakeOperate.gclsResizeObject.Resize(per)
+                                                        Return Op(Of Button)("cmdFunctionUndo").Font.Size
+                                                    End Function)
+        Assert.Equal(15.75F, size(150))
+        Assert.Equal(10.5F, size(100))
+    End Sub
+End Class
