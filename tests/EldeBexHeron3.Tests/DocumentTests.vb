@@ -7,6 +7,7 @@ Imports C1.Win.C1FlexGrid
 ''' </summary>
 <Collection("App")>
 Public Class DocumentTests
+    Implements IDisposable
     Private ReadOnly App As AppFixture
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "heron-doc-" & Guid.NewGuid().ToString("N"))
     Private Shared ReadOnly FileDialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
@@ -14,6 +15,10 @@ Public Class DocumentTests
     Public Sub New(app As AppFixture)
         Me.App = app
         Directory.CreateDirectory(mDir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(mDir, True)
     End Sub
 
     Private Shared Function Op(Of T As Control)(name As String) As T
