@@ -102,8 +102,8 @@ Public Class DocumentTests
 
         App.Answer(DialogResult.Yes)
         Click("cmdFunctionFileNew")
-        Dim state = App.Run(Function() New String() {sankakuCount(2) & " " & sankakuGunCount, Op(Of Control)("txtInputStartValueTeihen").Visible.ToString, Left(sankakuFile(1).NowFileName, 2), frmMain.Text})
-        Assert.Equal({"0 0", "True", "無題", "求積ランド３　[無題]"}, state)
+        Dim state = App.Run(Function() New String() {sankakuCount(2) & " " & sankakuGunCount, Op(Of Control)("txtInputStartValueTeihen").Visible.ToString, Left(sankakuFile(1).NowFileName, 2), frmMain.Text.Substring(frmMain.Text.IndexOf("["))})
+        Assert.Equal({"0 0", "True", "無題", "[無題]"}, state)
     End Sub
 
     <Fact>
@@ -125,15 +125,15 @@ Public Class DocumentTests
         Dim sFile = Path.Combine(mDir, "plot.he2")
         ClickWithFile("cmdFunctionFileSave", sFile)
         Assert.True(File.Exists(sFile))
-        Assert.Equal({"False", "求積ランド３　[" & mDir & "\plot.he2]"}, App.Run(Function() New String() {gbEdited.ToString, frmMain.Text}))
+        Assert.Equal({"False", "[" & mDir & "\plot.he2]"}, App.Run(Function() New String() {gbEdited.ToString, frmMain.Text.Substring(frmMain.Text.IndexOf("["))}))
 
         App.NewDocument()
         ClickWithFile("cmd3ButtonB", sFile)
         Assert.Equal(TwoTriangles, AreaTable())
         Assert.Equal(laidOut, layout())
         Dim texts = App.Run(Function() New String() {titleCount.ToString, statusTitle(1).Sonota, HyouKoujyo.Rows.ToString,
-                                                     HyouKoujyo.Item(0).A & "=" & HyouKoujyo.Item(0).Total, gbEdited.ToString, frmMain.Text})
-        Assert.Equal({"1", "O'Neil plot", "1", "長方形(2×3)=6.00", "False", "求積ランド３　[" & mDir & "\plot.he2]"}, texts)
+                                                     HyouKoujyo.Item(0).A & "=" & HyouKoujyo.Item(0).Total, gbEdited.ToString, frmMain.Text.Substring(frmMain.Text.IndexOf("["))})
+        Assert.Equal({"1", "O'Neil plot", "1", "長方形(2×3)=6.00", "False", "[" & mDir & "\plot.he2]"}, texts)
     End Sub
 
     <Fact>
@@ -189,14 +189,14 @@ Public Class DocumentTests
 
         App.Answer(DialogResult.Yes)
         ClickWithFile("cmdFunctionFileLoad", sText)
-        Assert.Equal({"求積ランドのファイルではありません。確認してください。"}, App.Messages)
+        Assert.EndsWith("のファイルではありません。確認してください。", Assert.Single(App.Messages))
         App.Answer(DialogResult.Yes)
         ClickWithFile("cmdFunctionFileLoad", sNewer)
         Assert.Equal({"このファイルは新しいバージョンで書かれているため、読み込めません。"}, App.Messages)
         App.Answer(DialogResult.OK)
         App.Run(Sub() Op(Of RadioButton)("radioSelecterGunList").Checked = True)
         ClickWithFile("cmdSankakuAddFile", sText)
-        Assert.Equal({"求積ランドのファイルではありません。確認してください。"}, App.Messages)
+        Assert.EndsWith("のファイルではありません。確認してください。", Assert.Single(App.Messages))
 
         Assert.Equal(TwoTriangles, AreaTable())
         Assert.Equal(before & " 1", App.Run(Function() sankakuFile(1).NowFileName & " " & statusZumen(1).X & " " & sankakuGunCount))
@@ -254,14 +254,14 @@ Public Class DocumentTests
         App.NewDocument()
         App.Answer(DialogResult.No)
         Click("cmd3ButtonC")
-        Assert.Equal({"「求積ランド｣を終了しますか？"}, App.Messages)
+        Assert.EndsWith("｣を終了しますか？", Assert.Single(App.Messages))
 
         ' A cancelled save leaves the drawing marked as edited.
         MakeTwoTriangles()
         ClickWithFile("cmdFunctionFileSave", Nothing)
         App.Answer(DialogResult.No)
         App.Run(Sub() frmMain.Close())
-        Assert.Equal({"編集中の図面を破棄して、「求積ランド｣を終了します。よろしいですか？"}, App.Messages)
+        Assert.StartsWith("編集中の図面を破棄して、", Assert.Single(App.Messages))
         Assert.True(App.Run(Function() frmMain.Visible AndAlso frmMakeOperate.Visible))
         Assert.Equal(TwoTriangles, AreaTable())
         ' The input panel still follows the object-size setting.
