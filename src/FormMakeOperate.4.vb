@@ -186,8 +186,9 @@ Partial Friend Class FormMakeOperate
     Private Sub FormMakeOperate_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         Dim i As Integer
-        ' Releases only when no other handler has cancelled the close.
-        If e.Cancel = False Then
+        ' Releases only when no other handler has cancelled the close, and not while the main
+        ' window still asks before closing (it closes this form itself on Yes).
+        If e.Cancel = False AndAlso e.CloseReason <> CloseReason.MdiFormClosing Then
             For i = 0 To clsTextBoxNumeric.Length - 1
                 If clsTextBoxNumeric(i) Is Nothing = False Then
                     clsTextBoxNumeric(i) = Nothing
@@ -463,6 +464,11 @@ Partial Friend Class FormMakeOperate
         ' Cancelling an added triangle returns to the drawing; cancelling the first one returns to
         ' the start screen.
         If geShowMode = genumShowMode.eInputAddStart Then
+            '入力中に書き換えた図面１の辺を元に戻す
+            henCount(2) = henCountBackup
+            For i As Integer = 0 To 3
+                henBackup(i).Clone(Hen(i))
+            Next
             ShowForm(genumShowMode.eNormal)
         Else
             ShowForm(genumShowMode.eStart)
