@@ -46,6 +46,13 @@ Friend Class FormMain
 
 	End Sub
 
+	''' <summary>
+	''' Mono の終了処理は子フォームの全コントロールの Validating を起こすので、メイン画面では検証しない。
+	''' </summary>
+	Public Overrides Function ValidateChildren() As Boolean
+		Return True
+	End Function
+
 	Private Sub FormMain_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
 		On Error Resume Next
 

@@ -191,8 +191,9 @@ Partial Class FormPreviewOperate
     Private Sub FormPreviewOperate_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         On Error Resume Next
         ' Cleanup only runs when no earlier handler cancelled the close, so a cancelled close
-        ' keeps the helpers alive.
-        If Not e.Cancel Then
+        ' keeps the helpers alive; not while the main window still asks before closing (it
+        ' closes this form itself on Yes).
+        If Not e.Cancel AndAlso e.CloseReason <> CloseReason.MdiFormClosing Then
             For i As Integer = 0 To clsTextBoxNumeric.Length - 1
                 clsTextBoxNumeric(i) = Nothing
             Next

@@ -464,6 +464,15 @@ Public Class PreviewScreenTests
                              End Function)
         Assert.Equal(200D, undone)
 
+        ' 終了 → No after a save: the plain question (no panel field is validated into an edit), and
+        ' the panel keeps its resize helper for the size change below.
+        App.Run(Sub() gbEdited = False)
+        App.Answer(DialogResult.No)
+        App.Run(Sub() frmMain.Close())
+        Assert.EndsWith("｣を終了しますか？", App.Messages.Single())
+        Assert.False(App.Run(Function() gbEdited))
+        App.Answer(DialogResult.OK)
+
         ' その他設定: a larger panel size reaches this panel through its resize object.
         Dim h = App.Run(Function() Op(Of Button)("cmdFunctionPrint").Height)
         Modal(frmPreviewOperate, "cmdFunctionSetting")
