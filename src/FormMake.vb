@@ -77,6 +77,7 @@ Friend Class FormMake
                 ' Resetting to normal first puts the operate form in a known state before input
                 ' mode.
                 frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eNormal)
+                inputValue.Clear()
                 frmMakeOperate.ShowForm(FormMakeOperate.genumShowMode.eInput)
 
 
@@ -923,8 +924,6 @@ ErrorHandler:
             MsgBox("三角形を作成もしくは読込してください。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
         Else
             mdlSankaku.FileSave()
-            ' The edited flag is cleared once the save has run.
-            gbEdited = False
 
             If Err.Number Then
                 Err.Clear()
