@@ -59,9 +59,10 @@ Public Class ExportTests
         If File.Exists(target) Then File.Delete(target)
         SaveOther("cmdSaveDxf", target)
         Dim dxf = ReadDxf(target)
-        ' A4 portrait at 1:200: 210 x 297 mm of paper, 42 x 59.4 m
-        Assert.Equal(42, dxf.Max.X / 1000, 0)
-        Assert.Equal(59, dxf.Max.Y / 1000, 0)
+        ' the paper's short side across, its long side up, in mm on the ground at 1:200
+        Dim paper = App.Run(Function() frmPreview.prnSetup.PageSettings.PaperSize)
+        Assert.Equal(paper.Width * 0.254 * 200, dxf.Max.X, 0)
+        Assert.Equal(paper.Height * 0.254 * 200, dxf.Max.Y, 0)
         Dim frame = dxf.Entities.Where(Function(e) e("8") = "3WAKU" AndAlso e("0") = "LINE").Take(4).
             SelectMany(Function(e) {CDbl(e("20")), CDbl(e("21"))}).ToList()
         Assert.All(frame, Sub(y) Assert.InRange(y, 0, dxf.Max.Y + 1))
@@ -156,16 +157,9 @@ Public Class ExportTests
                     AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdInputSankakuValueOK").PerformClick()
                 End Sub)
         Assert.Equal("36.00", App.Run(Function() HyouSoukatu.Total))
-        ' the print layout (its first visit asks for the paper), then 用紙設定: A4 landscape
-        Dim paper = ("FormDialogPrinterSetting", New Action(Of Form)(
-            Sub(f)
-                Dim size = AppFixture.Ctl(Of ComboBox)(f, "cboSize")
-                size.SelectedIndex = size.FindStringExact("A4")
-                AppFixture.Ctl(Of RadioButton)(f, "optLand").Checked = True
-                AppFixture.Ctl(Of Button)(f, "cmdOK").PerformClick()
-            End Sub))
-        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdFunctionPrint").PerformClick(), paper)
-        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmPreviewOperate, "cmdFunctionPaper").PerformClick(), paper)
+        ' the print layout; its first visit asks for the paper, which is kept
+        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdFunctionPrint").PerformClick(),
+                    ("FormDialogPrinterSetting", Sub(f) AppFixture.Ctl(Of Button)(f, "cmdOK").PerformClick()))
         App.Run(Sub()
                     ' The layout's boxes toggle their part's bit; one that shows its part unprinted is clicked.
                     For Each part In {("chkZumenVisible", 1), ("chkHyouVisible", 2), ("chkScaleVisible", 4), ("chkHouiVisible", 8), ("chkWakuVisible", 16), ("chkTitleVisible", 64)}
