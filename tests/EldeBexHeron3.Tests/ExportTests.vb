@@ -9,13 +9,18 @@ Imports NPOI.HSSF.UserModel
 ''' </summary>
 <Collection("App")>
 Public Class ExportTests
+    Implements IDisposable
     Private ReadOnly App As AppFixture
-    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "heron-export-tests")
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "heron-export-" & Guid.NewGuid().ToString("N"))
     Private Const Title As String = "試験図面"
 
     Public Sub New(app As AppFixture)
         Me.App = app
         Directory.CreateDirectory(Dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(Dir, True)
     End Sub
 
     <Fact>
@@ -56,7 +61,6 @@ Public Class ExportTests
                                                      AppFixture.Ctl(Of Button)(f, "cmdOK").PerformClick()
                                                  End Sub))
         Dim target = Path.Combine(Dir, "portrait.dxf")
-        If File.Exists(target) Then File.Delete(target)
         SaveOther("cmdSaveDxf", target)
         Dim dxf = ReadDxf(target)
         ' the paper's short side across, its long side up, in mm on the ground at 1:200
@@ -113,7 +117,6 @@ Public Class ExportTests
         MakeSheet()
         For Each t In {("cmdSavePdf", "busy.pdf"), ("cmdSaveDxf", "busy.dxf")}
             Dim target = Path.Combine(Dir, t.Item2)
-            If Directory.Exists(target) Then Directory.Delete(target)
             Dim before = App.Run(Function() gsPdfFilePath & "|" & gsDxfFilePath)
             App.Answer(DialogResult.Cancel)
             SaveOther(t.Item1, target, Sub() Directory.CreateDirectory(target))
@@ -126,14 +129,12 @@ Public Class ExportTests
             Else
                 Assert.Empty(App.Messages)
             End If
-            Directory.Delete(target)
         Next
     End Sub
 
     Private Function MakeSheetAndExport(button As String, name As String) As String
         MakeSheet()
         Dim target = Path.Combine(Dir, name)
-        If File.Exists(target) Then File.Delete(target)
         App.Answer(DialogResult.No)
         SaveOther(button, target)
         Assert.True(File.Exists(target), name & " not written")
