@@ -129,6 +129,35 @@ Public Class AppFixture
         Return f
     End Function
 
+    ''' <summary>
+    ''' Runs click on the UI thread; a timer there answers each modal form it opens, once, by the
+    ''' name of the form's type, from the modal form's own message loop.
+    ''' </summary>
+    Public Sub WithDialogs(click As Action, ParamArray answers() As (Type As String, Answer As Action(Of Form)))
+        Run(Sub()
+                    Dim done As New HashSet(Of Form)
+                    Using tm As New Windows.Forms.Timer With {.Interval = 100}
+                        AddHandler tm.Tick, Sub()
+                                                For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+                                                    Dim a = answers.FirstOrDefault(Function(x) x.Type = f.GetType().Name)
+                                                    If a.Answer IsNot Nothing AndAlso f.Visible AndAlso done.Add(f) Then f.BeginInvoke(Sub() a.Answer(f))
+                                                Next
+                                            End Sub
+                        tm.Start()
+                        click()
+                    End Using
+                End Sub)
+    End Sub
+
+    ''' <summary>Answers Mono's open/save file dialog form with a path, or cancels it when the path is Nothing.</summary>
+    Public Shared Sub AnswerFileDialog(f As Form, sPath As String)
+        Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim dlg = f.GetType().GetField("owner", flags).GetValue(f)
+        Dim field = Function(n As String) GetType(FileDialog).GetField(n, flags).GetValue(dlg)
+        If sPath IsNot Nothing Then CType(field("fileNameComboBox"), ComboBox).Text = sPath
+        CType(field(If(sPath Is Nothing, "cancelButton", "openSaveButton")), Button).PerformClick()
+    End Sub
+
     Public Sub Run(action As Action)
         frmMain.Invoke(action)
     End Sub

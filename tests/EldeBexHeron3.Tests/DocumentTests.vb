@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports C1.Win.C1FlexGrid
 
 ''' <summary>
@@ -10,7 +9,6 @@ Public Class DocumentTests
     Implements IDisposable
     Private ReadOnly App As AppFixture
     Private ReadOnly mDir As String = Path.Combine(Path.GetTempPath(), "heron-doc-" & Guid.NewGuid().ToString("N"))
-    Private Shared ReadOnly FileDialogForm As Type = GetType(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)
 
     Public Sub New(app As AppFixture)
         Me.App = app
@@ -25,35 +23,13 @@ Public Class DocumentTests
         Return AppFixture.Ctl(Of T)(frmMakeOperate, name)
     End Function
 
-    Private Shared Function Field(o As Object, t As Type, name As String) As Object
-        Return t.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
-    End Function
-
-    ''' <summary>Clicks a button of the drawing-input panel, handing the first dialog of type dialogType to answer.</summary>
-    Private Sub Click(name As String, Optional dialogType As Type = Nothing, Optional answer As Action(Of Form) = Nothing)
-        App.Run(Sub()
-                    If answer IsNot Nothing Then
-                        Dim tm As New Windows.Forms.Timer With {.Interval = 100}
-                        AddHandler tm.Tick, Sub()
-                                                Dim f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso dialogType.IsInstanceOfType(x))
-                                                If f Is Nothing Then Exit Sub
-                                                tm.Stop()
-                                                answer(f)
-                                            End Sub
-                        tm.Start()
-                    End If
-                    Op(Of Button)(name).PerformClick()
-                End Sub)
+    Private Sub Click(name As String)
+        App.Run(Sub() Op(Of Button)(name).PerformClick())
     End Sub
 
     ''' <summary>Clicks a button whose file dialog is answered with sPath (Save/Open), or cancelled when sPath is Nothing.</summary>
     Private Sub ClickWithFile(name As String, sPath As String)
-        Click(name, FileDialogForm,
-              Sub(f)
-                  Dim dlg = Field(f, FileDialogForm, "owner")
-                  If sPath IsNot Nothing Then CType(Field(dlg, GetType(FileDialog), "fileNameComboBox"), ComboBox).Text = sPath
-                  CType(Field(dlg, GetType(FileDialog), If(sPath Is Nothing, "cancelButton", "openSaveButton")), Button).PerformClick()
-              End Sub)
+        App.WithDialogs(Sub() Op(Of Button)(name).PerformClick(), ("DialogForm", Sub(f) AppFixture.AnswerFileDialog(f, sPath)))
     End Sub
 
     ''' <summary>A new document whose first triangle is entered on the start panel (red side up).</summary>
@@ -219,25 +195,16 @@ Public Class DocumentTests
         For Each row In {0, 2}
             Dim r = row
             listed.Clear()
-            Click("cmdSankakuAddFile", FileDialogForm,
-                  Sub(f)
-                      Dim dlg = Field(f, FileDialogForm, "owner")
-                      CType(Field(dlg, GetType(FileDialog), "fileNameComboBox"), ComboBox).Text = sFile
-                      Dim tm As New Windows.Forms.Timer With {.Interval = 100}
-                      AddHandler tm.Tick, Sub()
-                                              Dim sel = Application.OpenForms.OfType(Of FormDialogLoadSelectGun).FirstOrDefault(Function(x) x.Visible)
-                                              If sel Is Nothing Then Exit Sub
-                                              tm.Stop()
-                                              Dim g = AppFixture.Ctl(Of C1FlexGrid)(sel, "GridGunList")
-                                              For i = 1 To g.Rows.Count - 1
-                                                  listed.Add(ThatsNull(g(i, 2)))
-                                              Next
-                                              If r > 0 Then g.Row = r
-                                              AppFixture.Ctl(Of Button)(sel, "ButtonOK").PerformClick()
-                                          End Sub
-                      tm.Start()
-                      CType(Field(dlg, GetType(FileDialog), "openSaveButton"), Button).PerformClick()
-                  End Sub)
+            App.WithDialogs(Sub() Op(Of Button)("cmdSankakuAddFile").PerformClick(),
+                            ("DialogForm", Sub(f) AppFixture.AnswerFileDialog(f, sFile)),
+                            ("FormDialogLoadSelectGun", Sub(sel)
+                                                            Dim g = AppFixture.Ctl(Of C1FlexGrid)(sel, "GridGunList")
+                                                            For i = 1 To g.Rows.Count - 1
+                                                                listed.Add(ThatsNull(g(i, 2)))
+                                                            Next
+                                                            If r > 0 Then g.Row = r
+                                                            AppFixture.Ctl(Of Button)(sel, "ButtonOK").PerformClick()
+                                                        End Sub))
             Assert.Equal({"lot", "（控除項目：1行）"}, listed)
         Next
 

@@ -55,7 +55,7 @@ Public Class ExportTests
     <Fact>
     Public Sub DxfOfPortraitSheetKeepsTheSheetInItsExtents()
         MakeSheet()
-        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmPreviewOperate, "cmdFunctionPaper").PerformClick(),
+        App.WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmPreviewOperate, "cmdFunctionPaper").PerformClick(),
                     ("FormDialogPrinterSetting", Sub(f)
                                                      AppFixture.Ctl(Of RadioButton)(f, "optPort").Checked = True
                                                      AppFixture.Ctl(Of Button)(f, "cmdOK").PerformClick()
@@ -159,7 +159,7 @@ Public Class ExportTests
                 End Sub)
         Assert.Equal("36.00", App.Run(Function() HyouSoukatu.Total))
         ' the print layout; its first visit asks for the paper, which is kept
-        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdFunctionPrint").PerformClick(),
+        App.WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdFunctionPrint").PerformClick(),
                     ("FormDialogPrinterSetting", Sub(f) AppFixture.Ctl(Of Button)(f, "cmdOK").PerformClick()))
         App.Run(Sub()
                     ' The layout's boxes toggle their part's bit; one that shows its part unprinted is clicked.
@@ -178,35 +178,12 @@ Public Class ExportTests
 
     ''' <summary>ファイル出力, the format's button, then the save dialog with the target path (and saved, as it closes).</summary>
     Private Sub SaveOther(button As String, target As String, Optional saved As Action = Nothing)
-        WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmPreviewOperate, "cmdFunctionSaveFileOther").PerformClick(),
+        App.WithDialogs(Sub() AppFixture.Ctl(Of Button)(frmPreviewOperate, "cmdFunctionSaveFileOther").PerformClick(),
                     ("FormDialogSaveOther", Sub(f) AppFixture.Ctl(Of Button)(f, button).PerformClick()),
                     ("DialogForm", Sub(f)
-                                       Dim dlg = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
-                                       Dim field = Function(n As String) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dlg)
-                                       CType(field("fileNameComboBox"), ComboBox).Text = target
-                                       CType(field("openSaveButton"), Button).PerformClick()
+                                       AppFixture.AnswerFileDialog(f, target)
                                        saved?.Invoke()
                                    End Sub))
-    End Sub
-
-    ''' <summary>
-    ''' Runs click on the UI thread; a timer there answers each modal form it opens, once, by the
-    ''' name of the form's type, from the modal form's own message loop.
-    ''' </summary>
-    Private Sub WithDialogs(click As Action, ParamArray answers() As (Type As String, Answer As Action(Of Form)))
-        App.Run(Sub()
-                    Dim done As New HashSet(Of Form)
-                    Using tm As New Windows.Forms.Timer With {.Interval = 100}
-                        AddHandler tm.Tick, Sub()
-                                                For Each f In Application.OpenForms.Cast(Of Form)().ToList()
-                                                    Dim a = answers.FirstOrDefault(Function(x) x.Type = f.GetType().Name)
-                                                    If a.Answer IsNot Nothing AndAlso f.Visible AndAlso done.Add(f) Then f.BeginInvoke(Sub() a.Answer(f))
-                                                Next
-                                            End Sub
-                        tm.Start()
-                        click()
-                    End Using
-                End Sub)
     End Sub
 
     Private Shared Function PdfText(file As String) As String

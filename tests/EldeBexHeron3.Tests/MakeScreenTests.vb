@@ -79,16 +79,6 @@ Public Class MakeScreenTests
         Raise(grid.Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
     End Sub
 
-    ''' <summary>Waits for the modal form of this type to be open and returns it.</summary>
-    Private Function OpenForm(typeName As String) As Form
-        For i = 1 To 200
-            Dim f = App.Run(Function() Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible))
-            If f IsNot Nothing Then Return f
-            Threading.Thread.Sleep(50)
-        Next
-        Throw New TimeoutException(typeName)
-    End Function
-
     ''' <summary>
     ''' Acts on a modal form, then waits until it is gone and the job that opened it has gone on
     ''' to its end.
@@ -103,11 +93,8 @@ Public Class MakeScreenTests
 
     ''' <summary>Answers the open or save file dialog with a path and its accept button.</summary>
     Private Sub AnswerFileDialog(fullPath As String)
-        Dim f = OpenForm("DialogForm")
-        Answer(f, Sub()
-                      f.Controls.OfType(Of ComboBox).First(Function(x) x.DropDownStyle = ComboBoxStyle.DropDown).Text = fullPath
-                      CType(f.AcceptButton, Button).PerformClick()
-                  End Sub)
+        Dim f = App.Dialog("DialogForm")
+        Answer(f, Sub() AppFixture.AnswerFileDialog(f, fullPath))
     End Sub
 
     ''' <summary>The cells of a grid row joined with "|".</summary>
@@ -494,7 +481,7 @@ Public Class MakeScreenTests
         FirstTriangle("5", "3", "4.1234")
         Assert.Equal("(1)|5.00|3.00|4.12|6.18|", Cells("gridMenseki", 1))
         frmMain.BeginInvoke(New Action(Sub() Click("cmdFunctionSetting")))
-        Dim dialog = OpenForm("FormDialogSetting")
+        Dim dialog = App.Dialog("FormDialogSetting")
         Answer(dialog, Sub()
                            ' Lengths to 1 place rounded down, areas to whole m² rounded up, line 0.5 mm, objects +20%.
                            AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundPosLine").SelectedIndex = 1
@@ -514,7 +501,7 @@ Public Class MakeScreenTests
         ' A line width outside 0.1 to 2 mm is refused and the dialog stays open.
         App.Answer(DialogResult.OK)
         frmMain.BeginInvoke(New Action(Sub() Click("cmdFunctionSetting")))
-        dialog = OpenForm("FormDialogSetting")
+        dialog = App.Dialog("FormDialogSetting")
         Answer(dialog, Sub()
                            AppFixture.Ctl(Of ComboBox)(dialog, "cboLineWidth").Text = "3"
                            AppFixture.Ctl(Of Button)(dialog, "cmdOk").PerformClick()
