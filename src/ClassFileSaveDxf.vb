@@ -197,9 +197,9 @@ Public Class ClassFileSaveDxf
         ' its orientation. "/ 1000 * 1000" leaves the value unchanged, so the extent is paper
         ' size × gwConvertInchToMm × preview scale, the same product the entity writers use for
         ' the page height.
-        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Height, frmPreview.prnSetup.PageSettings.PaperSize.Width) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)    'A3横  'A4 緯（m）
+        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Height, frmPreview.prnSetup.PageSettings.PaperSize.Width) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)
         sw.Write(" 20" & vbCrLf)
-        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)   'A3横  'A4 経（m）
+        sw.Write((IIf(frmPreview.prnSetup.PageSettings.Landscape, frmPreview.prnSetup.PageSettings.PaperSize.Width, frmPreview.prnSetup.PageSettings.PaperSize.Height) * gwConvertInchToMm * CDbl(previewInputScale) / 1000 * 1000).ToString & vbCrLf)
 
         sw.Write("  9" & vbCrLf)
         sw.Write("$LIMMIN" & vbCrLf)

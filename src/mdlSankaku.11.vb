@@ -70,6 +70,7 @@ Partial Module mdlSankaku
 
         Dim nPrintPaperKind As Integer = pDB.ExecuteScalarInteger("SELECT DataValue FROM Setting WHERE SettingName='PrintPaperKind'")
         For Each pPs As PaperSize In frmPreview.prnSetup.PrinterSettings.PaperSizes
+            'Mono は用紙をすべて Custom と返すので、保存した大きさでも見分ける
             If (pPs.Kind = nPrintPaperKind) AndAlso pPs.Width = pDB.ExecuteScalarInteger("SELECT DataValue FROM Setting WHERE SettingName='PrintPaperWidth'") AndAlso pPs.Height = pDB.ExecuteScalarInteger("SELECT DataValue FROM Setting WHERE SettingName='PrintPaperHeight'") Then
                 frmPreview.prnSetup.PageSettings.PaperSize = pPs
                 frmPreview.prnSetup.PageSettings.Landscape = pDB.ExecuteScalarInteger("SELECT DataValue FROM Setting WHERE SettingName='PrintLandscape'") = 1

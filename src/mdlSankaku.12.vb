@@ -8,9 +8,6 @@ Imports C1.C1Pdf
 Partial Module mdlSankaku
 
     'PDF出力時で確認ダイアログを表示しないフラグ
-    ''' <summary>
-    ''' These values match the Win32 print dialog flag bits, so they can be combined with Or.
-    ''' </summary>
 
 
     ''' <summary>
@@ -387,6 +384,12 @@ Partial Module mdlSankaku
         End If
     End Sub
 
+    'CheckInputValue の戻り値（ビットの組み合わせ）
+    Friend Const W_ERR_NOINPUT As Integer = 1
+    Friend Const W_ERR_DOUBLESHOSU As Integer = 2
+    Friend Const W_ERR_OVERMAX As Integer = 4
+    Friend Const W_ERR_OVERMIN As Integer = 8
+
     ''' <summary>
     ''' 入力値の妥当性チェック
     ''' </summary>
@@ -398,10 +401,6 @@ Partial Module mdlSankaku
     ''' <param name="HanteiMoji">データ文字列(入出力用)</param>
     ''' <returns>0:OK、1:空白、2:小数点が2つ以上、4:入力値域(大)、8:入力値域(小)不正</returns>
     ''' <remarks></remarks>
-    Friend Const W_ERR_NOINPUT As Integer = 1
-    Friend Const W_ERR_DOUBLESHOSU As Integer = 2
-    Friend Const W_ERR_OVERMAX As Integer = 4
-    Friend Const W_ERR_OVERMIN As Integer = 8
     Friend Function CheckInputValue(ByVal wMax As Decimal, ByVal wMin As Decimal, ByVal UeKeta As Integer, ByVal SitaKeta As Integer, ByVal nRoundMethod As Integer, ByRef HanteiMoji As String) As Integer
 
 

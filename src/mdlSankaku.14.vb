@@ -3,10 +3,6 @@ Option Explicit On
 Imports System.Math
 
 Partial Module mdlSankaku
-	''' <summary>
-	''' 180 / PI, about 57.2958. Dividing a degree value by it gives radians, as the preview and PDF
-	''' paths do.
-	''' </summary>
 
     ''' <summary>
     ''' Places labels for groups 1 to sankakuGunCount; errors are suppressed.

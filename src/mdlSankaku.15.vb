@@ -14,7 +14,6 @@ Module mdlSankaku
 	Friend henCount() As Integer 'レコード数
 	Friend currentHen As Integer
 	
-	'探してね
 	
 	Friend gsSankakuNameKakko As String
 	Friend gsSankakuNameKakkoScreen As String

@@ -27,7 +27,6 @@ Partial Module mdlSankaku
 	Public geHenPrinter As genumHenDisplay
 	
 	Public HyouKazu As Integer
-	'印刷データの型定数
 	
 	' 図面計算補助
 	

@@ -4,7 +4,6 @@ Imports VB = Microsoft.VisualBasic
 Imports System.IO
 Partial Module mdlSankaku
 
-    '度数法⇔弧度法変換係数
 
 
     '変数の宣言----------------------------------------------------

@@ -123,8 +123,8 @@ Partial Module mdlSankaku
         ' One FileInfo row is written per group, with FileId 1 to sankakuGunCount.
         For i = 1 To sc
             With sankakuFile(i)
-                aStr = i.ToString & ",'" & Replace(ThatsNull(.AutoFileName), "'", "''") & "','" & Replace(ThatsNull(.AutoFilePath), "'", "''") & "'," & .MensekiType _
-                & ",'" & Replace(ThatsNull(.NowFileName), "'", "''") & "','" & Replace(ThatsNull(.NowFilePath), "'", "''") & "'"
+                aStr = i.ToString & ",'" & ThatsNull(.AutoFileName) & "','" & ThatsNull(.AutoFilePath) & "'," & .MensekiType _
+                & ",'" & ThatsNull(.NowFileName) & "','" & ThatsNull(.NowFilePath) & "'"
                 clsDb.Execute("INSERT INTO FileInfo(" & aFld & ")VALUES(" & aStr & ")")
 
             End With
@@ -179,7 +179,7 @@ Partial Module mdlSankaku
             ' The first drawing label and the first table label take the fixed ids 1 and 2. The
             ' rest of each kind goes into the 100s and 200s ranges below.
             With statusZumen(1)
-                aStr = "1," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                aStr = "1," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                         & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                         & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                         & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Zumen1'" _
@@ -187,7 +187,7 @@ Partial Module mdlSankaku
                 clsDb.Execute("INSERT INTO Etc(" & aFld & ")VALUES(" & aStr & ")")
             End With
             With statusHyou(1)
-                aStr = "2," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                aStr = "2," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                         & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                         & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                         & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Hyo1'" _
@@ -198,7 +198,7 @@ Partial Module mdlSankaku
             ' The four extra labels get EtcId 3 + i, which is 4..7. Id 3 is never written.
             For i = 1 To 4
                 With statusEtc(i)
-                    aStr = (3 + i).ToString & "," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                    aStr = (3 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                             & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                             & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                             & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Etc" & i.ToString & "'" _
@@ -219,7 +219,7 @@ Partial Module mdlSankaku
 
             For i = 2 To n
                 With statusZumen(i)
-                    aStr = (100 + i).ToString & "," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                    aStr = (100 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                             & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                             & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                             & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Zumen" & i.ToString & "'" _
@@ -238,7 +238,7 @@ Partial Module mdlSankaku
                 End If
                 For i = 2 To n
                     With statusHyou(i)
-                        aStr = (200 + i).ToString & "," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                        aStr = (200 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                                 & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                                 & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                                 & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Hyo" & i.ToString & "'" _
@@ -258,7 +258,7 @@ Partial Module mdlSankaku
                 ' 202..205.
                 For i = 2 To HyouKazu + 1
                     With statusHyou(i)
-                        aStr = (200 + i).ToString & "," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                        aStr = (200 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                                 & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                                 & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                                 & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Hyo" & i.ToString & "'" _
@@ -279,7 +279,7 @@ Partial Module mdlSankaku
 
             For i = 1 To n
                 With statusTitle(i)
-                    aStr = (300 + i).ToString & "," & .X & "," & .Y & ",'" & Replace(ThatsNull(.Sonota), "'", "''") & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
+                    aStr = (300 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                             & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
                             & "," & (IIf(.FontUnderline, "1", "0")).ToString & "," & .FontColor & "," & .Angle _
                             & "," & .IroInner & "," & .IroStyle & "," & .HyoujiSettei & ",'" & ThatsNull(.Tekiyo) & "','Title" & i.ToString & "'" _
@@ -307,7 +307,7 @@ Partial Module mdlSankaku
         For n = 1 To sankakuCount(sankakuGunCount + 1)
             With Sankaku(n)
                 aStr = "1," & n.ToString & ",'" & Replace(.Bangou0, "'", "''") & "'," & .x1 & "," & .y1 & "," & .x2 & "," & .y2 & "," & .x3 & "," & .y3 _
-               & ",'" & Replace(ThatsNull(.Comment1), "'", "''") & "','" & Replace(ThatsNull(.Comment2), "'", "''") & "'" _
+               & ",'" & ThatsNull(.Comment1) & "','" & ThatsNull(.Comment2) & "'" _
                & "," & .MotoHen & "," & .Zure1 & "," & .Zure2 & "," & .HyoujiSettei _
                & "," & .Aka & "," & .Akak & "," & .Ao & "," & .Aok _
                & "," & .SLX(0) & "," & .SLY(0) & "," & .SLX(1) & "," & .SLY(1) & "," & .SLX(2) & "," & .SLY(2) & "," & .SLX(3) & "," & .SLY(3) _

@@ -462,6 +462,7 @@ Partial Friend Module mdlSankaku
         Dim nPaperKind As Integer = GetXmlSettingIntInit(gsSettingPath, "Paper", "PageKind", Printing.PaperKind.A3)
         Dim sizeValue As SizeF
         For Each pss As Printing.PaperSize In frmPreview.prnSetup.PrinterSettings.PaperSizes
+            'Mono は用紙をすべて Custom と返すので、名前でも探す
             If pss.Kind = nPaperKind OrElse pss.PaperName = CType(nPaperKind, Printing.PaperKind).ToString Then
                 frmPreview.prnSetup.PageSettings.PaperSize = pss
                 Exit For

@@ -69,10 +69,7 @@ Namespace C1.C1Pdf
         End Property
 
         ''' <summary>Degrees counter-clockwise, about the bottom-left corner of each DrawString's text box.</summary>
-        Public Property RotateAngle As Single
-            Get
-                Return _rotate
-            End Get
+        Public WriteOnly Property RotateAngle As Single
             Set(value As Single)
                 _rotate = value
             End Set
@@ -109,10 +106,6 @@ Namespace C1.C1Pdf
         End Function
 
         ' ---- lines ----
-
-        Public Sub DrawLine(pen As Pen, x1 As Single, y1 As Single, x2 As Single, y2 As Single)
-            DrawLine(pen, CDbl(x1), CDbl(y1), CDbl(x2), CDbl(y2))
-        End Sub
 
         Public Sub DrawLine(pen As Pen, x1 As Double, y1 As Double, x2 As Double, y2 As Double)
             Gfx().DrawLine(ToXPen(pen), x1, y1, x2, y2)

@@ -74,13 +74,12 @@ Namespace C1.Win.C1FlexGrid
                 If Not fromCode Then Return False
                 CancelEdit()
             End If
-            Dim oldRange As New CellRange(Me, _row, _col, _row, _col)
             _row = row : _col = col
             EnsureVisible(row, col)
             Redraw()
             RaiseEvent RowColChange(Me, EventArgs.Empty)
             RaiseEvent EnterCell(Me, EventArgs.Empty)
-            RaiseEvent AfterRowColChange(Me, New RangeEventArgs(oldRange, New CellRange(Me, row, col, row, col)))
+            RaiseEvent AfterRowColChange(Me, New RangeEventArgs(New CellRange(Me, row, col, row, col)))
             RaiseEvent SelChange(Me, EventArgs.Empty)
             Return True
         End Function

@@ -149,11 +149,10 @@ Namespace C1.Win.C1FlexGrid
 
     Public Class RangeEventArgs
         Inherits EventArgs
-        Public ReadOnly Property OldRange As CellRange
         Public ReadOnly Property NewRange As CellRange
         Public Property Cancel As Boolean
-        Friend Sub New(oldRange As CellRange, newRange As CellRange)
-            Me.OldRange = oldRange : Me.NewRange = newRange
+        Friend Sub New(newRange As CellRange)
+            Me.NewRange = newRange
         End Sub
     End Class
 

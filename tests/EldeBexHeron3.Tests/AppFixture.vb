@@ -1,4 +1,5 @@
 Imports System.Threading
+Imports C1.Win.C1FlexGrid
 
 ''' <summary>
 ''' Sets the program up as Main does after CheckDll (which stays in force and is not called):
@@ -109,6 +110,24 @@ Public Class AppFixture
     Public Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
+
+    ''' <summary>Raises a protected On… method of a control, as a key, a mouse button or the wheel does.</summary>
+    Public Shared Sub Raise(ctl As Control, method As String, e As EventArgs)
+        ctl.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
+    End Sub
+
+    ''' <summary>Edits a cell with the keys a user presses: Home and the arrows to it, F2, the text, Enter.</summary>
+    Public Shared Sub EditCell(grid As C1FlexGrid, row As Integer, col As Integer, text As String)
+        grid.Row = row
+        Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Home))
+        For i = 1 To grid.Cols.Count
+            If grid.Col >= col Then Exit For
+            Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Right))
+        Next
+        Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.F2))
+        grid.Editor.Text = text
+        Raise(grid.Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
 
     ''' <summary>Polls done every 100 ms until it holds; throws after tries polls.</summary>
     Public Shared Sub Wait(done As Func(Of Boolean), Optional tries As Integer = 200)

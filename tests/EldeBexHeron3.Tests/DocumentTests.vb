@@ -45,14 +45,14 @@ Public Class DocumentTests
                 End Sub)
     End Sub
 
-    ''' <summary>Two triangles through the input panel: 10/8/6, then 7/5 on its last side, 摘要 "Tom's yard".</summary>
+    ''' <summary>Two triangles through the input panel: 10/8/6, then 7/5 on its last side, 摘要 "North yard".</summary>
     Private Sub MakeTwoTriangles()
         StartDrawing("10", "8", "6")
         App.Run(Sub()
                     frmMake.BranchOperation(Keys.Enter, 0)
                     Op(Of TextBox)("txtAka").Text = "7"
                     Op(Of TextBox)("txtAo").Text = "5"
-                    Op(Of TextBox)("txtOutline").Text = "Tom's yard"
+                    Op(Of TextBox)("txtOutline").Text = "North yard"
                     Op(Of Button)("cmdInputSankakuValueOK").PerformClick()
                 End Sub)
     End Sub
@@ -66,7 +66,7 @@ Public Class DocumentTests
                        End Function)
     End Function
 
-    Private Const TwoTriangles As String = "(1)|10.00|8.00|6.00|24.00|;(2)|6.00|7.00|5.00|14.70|Tom's yard;総面積(㎡)|38.70"
+    Private Const TwoTriangles As String = "(1)|10.00|8.00|6.00|24.00|;(2)|6.00|7.00|5.00|14.70|North yard;総面積(㎡)|38.70"
 
     <Fact>
     Public Sub NewAsksWhileThereAreTrianglesThenClearsToAnUntitledDocument()
@@ -87,7 +87,7 @@ Public Class DocumentTests
         MakeTwoTriangles()
         ' The title and the deduction row as the print-layout screen keeps them.
         App.Run(Sub()
-                    statusTitle(1).Sonota = "O'Neil plot"
+                    statusTitle(1).Sonota = "Oak plot"
                     HyouKoujyo.Rows = 1
                     HyouKoujyo.Item(0).Num = "控除"
                     HyouKoujyo.Item(0).A = "長方形(2×3)"
@@ -109,7 +109,7 @@ Public Class DocumentTests
         Assert.Equal(laidOut, layout())
         Dim texts = App.Run(Function() New String() {titleCount.ToString, statusTitle(1).Sonota, HyouKoujyo.Rows.ToString,
                                                      HyouKoujyo.Item(0).A & "=" & HyouKoujyo.Item(0).Total, gbEdited.ToString, frmMain.Text.Substring(frmMain.Text.IndexOf("["))})
-        Assert.Equal({"1", "O'Neil plot", "1", "長方形(2×3)=6.00", "False", "[" & mDir & "\plot.he2]"}, texts)
+        Assert.Equal({"1", "Oak plot", "1", "長方形(2×3)=6.00", "False", "[" & mDir & "\plot.he2]"}, texts)
     End Sub
 
     <Fact>
@@ -122,7 +122,7 @@ Public Class DocumentTests
                           String.Concat(Enumerable.Repeat(rec, 6)) & String.Join(",", Enumerable.Repeat("0", 24)) & vbCrLf &
                           "0,0,""Old title"",#FALSE#,0,#FALSE#,"""",12,#FALSE#,#FALSE#,0,0" & vbCrLf &
                           """(1)"",0,0,10,0,3.6,4.8,"""","""",1,0,0" & vbCrLf &
-                          """(2)"",0,0,3.6,4.8,-3.319184,3.739388,""Tom's yard"","""",1,0,0" & vbCrLf &
+                          """(2)"",0,0,3.6,4.8,-3.319184,3.739388,""North yard"","""",1,0,0" & vbCrLf &
                           "0,0,-3.319184,3.739388,1,0,0,0,0,0,0,0" & vbCrLf & "-3.319184,3.739388,3.6,4.8,1,0,0,0,0,0,0,0" & vbCrLf &
                           "3.6,4.8,10,0,2,0,0,0,0,0,0,0" & vbCrLf & "10,0,0,0,1,0,0,0,0,0,0,0" & vbCrLf)
         App.NewDocument()
@@ -157,7 +157,12 @@ Public Class DocumentTests
         Dim sNewer = Path.Combine(mDir, "newer.he2")
         File.Copy(sDoc, sNewer)
         Dim db As New ClassHandleDatabase With {.ConnectionPath = sNewer}
-        db.Execute("UPDATE Setting SET DataString='Heron_V300' WHERE SettingName='FileVersion'")
+        db.ConnectionOpen()
+        Using cmd As New System.Data.SQLite.SQLiteCommand("UPDATE Setting SET DataString=@Version WHERE SettingName=@Name", db.GetCon())
+            cmd.Parameters.AddWithValue("@Version", "Heron_V300")
+            cmd.Parameters.AddWithValue("@Name", "FileVersion")
+            cmd.ExecuteNonQuery()
+        End Using
         db.ConnectionDispose()
         Dim sText = Path.Combine(mDir, "text.he2")
         File.WriteAllText(sText, "not a document")

@@ -1,5 +1,4 @@
 Imports System.Diagnostics
-Imports System.Reflection
 Imports System.Text
 Imports NPOI.HSSF.UserModel
 
@@ -168,10 +167,7 @@ Public Class ExportTests
                         If (gePrintStatus And part.Item2) = 0 Then box.Checked = Not box.Checked
                     Next
                     Dim grid = AppFixture.Ctl(Of C1.Win.C1FlexGrid.C1FlexGrid)(frmPreviewOperate, "gridTitle")
-                    grid.Row = 0
-                    grid.StartEditing()
-                    grid.Editor.Text = Title
-                    GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid.Editor, {New KeyEventArgs(Keys.Enter)})
+                    AppFixture.EditCell(grid, 0, 0, Title)
                 End Sub)
         Assert.Equal({"95", Title}, App.Run(Function() New String() {CStr(gePrintStatus And 95), statusTitle(1).Sonota}))
     End Sub

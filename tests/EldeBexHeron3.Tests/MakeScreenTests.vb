@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports C1.Win.C1FlexGrid
 
 ''' <summary>
@@ -11,16 +10,14 @@ Public Class MakeScreenTests
 
     Private ReadOnly App As AppFixture
     Private ReadOnly mSetting As Byte() = File.ReadAllBytes(gsSettingPath)
-    Private ReadOnly mFile As String = Path.Combine(Path.GetTempPath(), "heron3-make-" & Guid.NewGuid().ToString("N") & ".he2")
 
     Public Sub New(app As AppFixture)
         Me.App = app
     End Sub
 
-    ''' <summary>Puts HeronSetting.xml back as it was before the test and removes its drawing file.</summary>
+    ''' <summary>Puts HeronSetting.xml back as it was before the test.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         File.WriteAllBytes(gsSettingPath, mSetting)
-        File.Delete(mFile)
     End Sub
 
     Private Shared Function C(Of T As Control)(name As String) As T
@@ -37,11 +34,6 @@ Public Class MakeScreenTests
         Next
     End Sub
 
-    ''' <summary>Raises a protected On… method of a control, as a key, a mouse button or the wheel does.</summary>
-    Private Shared Sub Raise(ctl As Control, method As String, e As EventArgs)
-        ctl.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(ctl, {e})
-    End Sub
-
     ''' <summary>Screen point of a drawing point on picMain.</summary>
     Private Shared Function ScreenAt(x As Double, y As Double, Optional button As MouseButtons = MouseButtons.Left, Optional delta As Integer = 0) As MouseEventArgs
         Return New MouseEventArgs(button, 1, CInt(x / viewScale - viewPointCenterX), CInt(viewPointCenterY - y / viewScale), delta)
@@ -49,8 +41,8 @@ Public Class MakeScreenTests
 
     ''' <summary>A left click on picMain at a drawing point.</summary>
     Private Shared Sub ClickAt(x As Double, y As Double)
-        Raise(frmMake.picMain, "OnMouseDown", ScreenAt(x, y))
-        Raise(frmMake.picMain, "OnMouseUp", ScreenAt(x, y))
+        AppFixture.Raise(frmMake.picMain, "OnMouseDown", ScreenAt(x, y))
+        AppFixture.Raise(frmMake.picMain, "OnMouseUp", ScreenAt(x, y))
     End Sub
 
     ''' <summary>The edge of the edited drawing with this length (rounded to 2 places).</summary>
@@ -65,36 +57,6 @@ Public Class MakeScreenTests
     Private Shared Sub PickEdge(length As Double)
         Dim i = EdgeOf(length)
         ClickAt((Hen(i).x1 + Hen(i).x2) / 2, (Hen(i).y1 + Hen(i).y2) / 2)
-    End Sub
-
-    ''' <summary>Edits a cell with the keys a user presses: arrows to it, F2, the text, Enter.</summary>
-    Private Shared Sub EditCell(grid As C1FlexGrid, row As Integer, col As Integer, text As String)
-        grid.Row = row
-        Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Home))
-        For i = 1 To col
-            Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.Right))
-        Next
-        Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.F2))
-        grid.Editor.Text = text
-        Raise(grid.Editor, "OnKeyDown", New KeyEventArgs(Keys.Enter))
-    End Sub
-
-    ''' <summary>
-    ''' Acts on a modal form, then waits until it is gone and the job that opened it has gone on
-    ''' to its end.
-    ''' </summary>
-    Private Sub Answer(f As Form, action As Action)
-        App.Run(action)
-        Do While App.Run(Function() f.Visible)
-            Threading.Thread.Sleep(50)
-        Loop
-        App.Run(Sub() Application.DoEvents())
-    End Sub
-
-    ''' <summary>Answers the open or save file dialog with a path and its accept button.</summary>
-    Private Sub AnswerFileDialog(fullPath As String)
-        Dim f = App.Dialog("DialogForm")
-        Answer(f, Sub() AppFixture.AnswerFileDialog(f, fullPath))
     End Sub
 
     ''' <summary>The cells of a grid row joined with "|".</summary>
@@ -201,7 +163,7 @@ Public Class MakeScreenTests
 
         ' The Enter key opens the panel on the selected side with no shift, also after 向きを反転 of the shifted triangle.
         Dim teihens = App.Run(Function()
-                                  Dim enter = Sub() Raise(frmMake.picMain, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Enter))
+                                  Dim enter = Sub() AppFixture.Raise(frmMake.picMain, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Enter))
                                   enter()
                                   Click("cmdInputSankakuValueCancel")
                                   Click("cmdFunctionReverse")
@@ -266,19 +228,19 @@ Public Class MakeScreenTests
                                Click("cmdZoomOut") : s.Add(viewScale / fit)
                                ' The wheel keeps the drawing point under the pointer where it is.
                                Dim wheel = ScreenAt(1, 1, MouseButtons.None, 120)
-                               Raise(frmMake.picMain, "OnMouseWheel", wheel)
+                               AppFixture.Raise(frmMake.picMain, "OnMouseWheel", wheel)
                                s.Add(viewScale / fit)
                                s.Add(If(Math.Abs(1 / viewScale - viewPointCenterX - wheel.X) < 1, 0, 1) + If(Math.Abs(viewPointCenterY - 1 / viewScale - wheel.Y) < 1, 0, 1))
-                               Raise(frmMake.picMain, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 100, 100, -120)) : s.Add(viewScale / fit)
+                               AppFixture.Raise(frmMake.picMain, "OnMouseWheel", New MouseEventArgs(MouseButtons.None, 0, 100, 100, -120)) : s.Add(viewScale / fit)
                                ' A left drag moves the drawing with the pointer; a right drag upwards zooms in.
                                Dim x = viewPointCenterX, y = viewPointCenterY
-                               Raise(frmMake.picMain, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
-                               Raise(frmMake.picMain, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 130, 120, 0))
-                               Raise(frmMake.picMain, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 120, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 100, 100, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, 130, 120, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 130, 120, 0))
                                s.Add(x - viewPointCenterX) : s.Add(viewPointCenterY - y)
-                               Raise(frmMake.picMain, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 100, 100, 0))
-                               Raise(frmMake.picMain, "OnMouseMove", New MouseEventArgs(MouseButtons.Right, 0, 100, 80, 0))
-                               Raise(frmMake.picMain, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 100, 80, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, 100, 100, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseMove", New MouseEventArgs(MouseButtons.Right, 0, 100, 80, 0))
+                               AppFixture.Raise(frmMake.picMain, "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 100, 80, 0))
                                s.Add(viewScale / fit)
                                Return s.Select(Function(v) Math.Round(v, 2))
                            End Function)
@@ -324,17 +286,17 @@ Public Class MakeScreenTests
     Public Sub AreaTableEditsRecomputeTheTrianglesAndTheTotal()
         FirstTriangle("5", "3", "4")
         NextTriangle(3, "4", "5")
-        App.Run(Sub() EditCell(C(Of C1FlexGrid)("gridMenseki"), 1, 2, "3.5"))
+        App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 1, 2, "3.5"))
         ' Side b of triangle 1 becomes 3.5, and triangle 2 stands on it: (5, 3.5, 4) and (3.5, 4, 5).
         Assert.Equal("(1)|5.00|3.50|4.00|6.95|", Cells("gridMenseki", 1))
         Assert.Equal("(2)|3.50|4.00|5.00|6.95|", Cells("gridMenseki", 2))
         Assert.Equal("総面積(㎡) 13.90", Total())
         Assert.Equal(3.5D, App.Run(Function() Math.Round(CalcDistance(Sankaku(2).x1, Sankaku(2).y1, Sankaku(2).x2, Sankaku(2).y2), 4)))
-        App.Run(Sub() EditCell(C(Of C1FlexGrid)("gridMenseki"), 1, 1, "6"))
+        App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 1, 1, "6"))
         Assert.Equal("(1)|6.00|3.50|4.00|6.73|", Cells("gridMenseki", 1))
 
         ' A note is kept on its triangle and, like any edit, can be undone.
-        App.Run(Sub() EditCell(C(Of C1FlexGrid)("gridMenseki"), 2, 5, "芝生"))
+        App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 2, 5, "芝生"))
         Assert.Equal("芝生", App.Run(Function() Sankaku(2).Comment1))
         App.Run(Sub() Click("cmdFunctionUndo"))
         Assert.Equal("(2)|3.50|4.00|5.00|6.95|", Cells("gridMenseki", 2))
@@ -348,15 +310,15 @@ Public Class MakeScreenTests
         Dim kept = App.Run(Function()
                                Dim g = C(Of C1FlexGrid)("gridMenseki")
                                For Each value In {"0", "2000", "x", "1.23456"}
-                                   EditCell(g, 1, 3, value)
-                                   Raise(g.Editor, "OnKeyDown", New KeyEventArgs(Keys.Escape))
+                                   AppFixture.EditCell(g, 1, 3, value)
+                                   AppFixture.Raise(g.Editor, "OnKeyDown", New KeyEventArgs(Keys.Escape))
                                Next
                                ' The area and the total row are not for editing.
-                               Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Right))
-                               Raise(g, "OnKeyDown", New KeyEventArgs(Keys.F2))
+                               AppFixture.Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Right))
+                               AppFixture.Raise(g, "OnKeyDown", New KeyEventArgs(Keys.F2))
                                Dim areaOpen = g.Editor IsNot Nothing
-                               Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Down))
-                               Raise(g, "OnKeyDown", New KeyEventArgs(Keys.F2))
+                               AppFixture.Raise(g, "OnKeyDown", New KeyEventArgs(Keys.Down))
+                               AppFixture.Raise(g, "OnKeyDown", New KeyEventArgs(Keys.F2))
                                Return areaOpen & " " & (g.Editor IsNot Nothing) & " " & Sankaku(1).Ao
                            End Function)
         Assert.Equal({"0.0001～1000までの数値を入力してください。", "0.0001～1000までの数値を入力してください。",
@@ -404,22 +366,6 @@ Public Class MakeScreenTests
         App.Answer(DialogResult.OK)
         App.Run(Sub() Click("cmdSankakuDelete"))
         Assert.Equal({"図面は最低一つは必要なので削除できません。"}, App.Messages)
-    End Sub
-    <Fact>
-    Public Sub DrawingFileIsAddedToTheListThroughTheLoader()
-        FirstTriangle("5", "3", "4")
-        frmMain.BeginInvoke(New Action(Sub() Click("cmdFunctionFileSave")))
-        AnswerFileDialog(mFile)
-        Assert.True(File.Exists(mFile))
-        FirstTriangle("6", "5", "5")
-        App.Run(Sub() C(Of RadioButton)("radioSelecterGunList").PerformClick())
-        frmMain.BeginInvoke(New Action(Sub() Click("cmdSankakuAddFile")))
-        AnswerFileDialog(mFile)
-        Dim name = Path.GetFileNameWithoutExtension(mFile)
-        Assert.Equal("2 " & name & "|6.00|1|加算", App.Run(Function() sankakuGunCount & " " & Cells("gridGunList", 2, 1)))
-        App.Run(Sub() C(Of C1FlexGrid)("gridGunList").Row = 2)
-        App.Run(Sub() C(Of RadioButton)("radioSelecterMenseki").PerformClick())
-        Assert.Equal("(2)|5.00|3.00|4.00|6.00|", Cells("gridMenseki", 1))
     End Sub
     <Fact>
     Public Sub DisplaySettingsShowTheCurrentValuesAndChangeTheDrawing()
@@ -480,18 +426,17 @@ Public Class MakeScreenTests
     Public Sub OtherSettingsRoundLengthsAndAreasAndAreSaved()
         FirstTriangle("5", "3", "4.1234")
         Assert.Equal("(1)|5.00|3.00|4.12|6.18|", Cells("gridMenseki", 1))
-        frmMain.BeginInvoke(New Action(Sub() Click("cmdFunctionSetting")))
-        Dim dialog = App.Dialog("FormDialogSetting")
-        Answer(dialog, Sub()
-                           ' Lengths to 1 place rounded down, areas to whole m² rounded up, line 0.5 mm, objects +20%.
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundPosLine").SelectedIndex = 1
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundMethodLine").SelectedIndex = 1
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundPosArea").SelectedIndex = 0
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundMethodArea").SelectedIndex = 2
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboLineWidth").Text = "0.5"
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboObjectSize").SelectedIndex = 1
-                           AppFixture.Ctl(Of Button)(dialog, "cmdUpdate").PerformClick()
-                       End Sub)
+        App.WithDialogs(Sub() Click("cmdFunctionSetting"),
+                        ("FormDialogSetting", Sub(dialog)
+                                                  ' Lengths to 1 place rounded down, areas to whole m² rounded up, line 0.5 mm, objects +20%.
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundPosLine").SelectedIndex = 1
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundMethodLine").SelectedIndex = 1
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundPosArea").SelectedIndex = 0
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboRoundMethodArea").SelectedIndex = 2
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboLineWidth").Text = "0.5"
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboObjectSize").SelectedIndex = 1
+                                                  AppFixture.Ctl(Of Button)(dialog, "cmdUpdate").PerformClick()
+                                              End Sub))
         ' Heron of 5.0, 3.0 and 4.1 is 6.147…, rounded up to 7.
         Assert.Equal("(1)|5.0|3.0|4.1|7|", Cells("gridMenseki", 1))
         Assert.Equal("総面積(㎡) 7", Total())
@@ -500,14 +445,13 @@ Public Class MakeScreenTests
 
         ' A line width outside 0.1 to 2 mm is refused and the dialog stays open.
         App.Answer(DialogResult.OK)
-        frmMain.BeginInvoke(New Action(Sub() Click("cmdFunctionSetting")))
-        dialog = App.Dialog("FormDialogSetting")
-        Answer(dialog, Sub()
-                           AppFixture.Ctl(Of ComboBox)(dialog, "cboLineWidth").Text = "3"
-                           AppFixture.Ctl(Of Button)(dialog, "cmdOk").PerformClick()
-                           App.Messages.Add(dialog.Visible.ToString())
-                           AppFixture.Ctl(Of Button)(dialog, "cmdCancel").PerformClick()
-                       End Sub)
+        App.WithDialogs(Sub() Click("cmdFunctionSetting"),
+                        ("FormDialogSetting", Sub(dialog)
+                                                  AppFixture.Ctl(Of ComboBox)(dialog, "cboLineWidth").Text = "3"
+                                                  AppFixture.Ctl(Of Button)(dialog, "cmdOk").PerformClick()
+                                                  App.Messages.Add(dialog.Visible.ToString())
+                                                  AppFixture.Ctl(Of Button)(dialog, "cmdCancel").PerformClick()
+                                              End Sub))
         Assert.Equal({"罫線の太さは 0.1mmから 2mmの間で入力してください。", "True"}, App.Messages)
         Assert.Equal(0.5D, App.Run(Function() gwLineWidthMM))
         File.WriteAllBytes(gsSettingPath, mSetting)

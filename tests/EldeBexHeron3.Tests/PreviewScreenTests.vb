@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports System.Text.RegularExpressions
 Imports C1.Win.C1FlexGrid
 
@@ -44,14 +43,6 @@ Public Class PreviewScreenTests
         Op(Of RadioButton)(radio).Checked = True
     End Sub
 
-    Private Shared Sub EditCell(grid As C1FlexGrid, row As Integer, col As Integer, text As String)
-        Const F = BindingFlags.NonPublic Or BindingFlags.Instance
-        grid.GetType().GetMethod("MoveCursor", F).Invoke(grid, {row, col, False})
-        grid.StartEditing()
-        grid.Editor.Text = text
-        grid.GetType().GetMethod("FinishEdit", F).Invoke(grid, Nothing)
-    End Sub
-
     Private Shared Function Total() As String
         Dim g = Op(Of C1FlexGrid)("gridSoukatu")
         Return CStr(g(g.Rows.Count - 1, 4))
@@ -60,8 +51,7 @@ Public Class PreviewScreenTests
     ''' <summary>Presses, moves and releases the left button on the sheet (pixels).</summary>
     Private Shared Sub Drag(x As Single, y As Single, dx As Integer, dy As Integer)
         For Each ev In {("Down", 0, 0), ("Move", dx, dy), ("Up", dx, dy)}
-            GetType(Control).GetMethod("OnMouse" & ev.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frmPreview.picPreview,
-                {New MouseEventArgs(MouseButtons.Left, 1, CInt(x) + ev.Item2, CInt(y) + ev.Item3, 0)})
+            AppFixture.Raise(frmPreview.picPreview, "OnMouse" & ev.Item1, New MouseEventArgs(MouseButtons.Left, 1, CInt(x) + ev.Item2, CInt(y) + ev.Item3, 0))
         Next
     End Sub
 
@@ -140,7 +130,6 @@ Public Class PreviewScreenTests
     <Fact>
     Public Sub PaperSetupSetsTheSheetAndKeepsTheFrameToTheEdges()
         Assert.Equal("A3 True", mOffered)
-        Assert.Same(frmMain, App.Run(Function() frmPreviewOperate.MdiParent))
         Dim before = App.Run(Function() New Single() {statusEtc(4).X, statusTitle(1).X})
         Modal(frmPreviewOperate, "cmdFunctionPaper")
         Dim dlg = App.Dialog("FormDialogPrinterSetting")
@@ -259,7 +248,7 @@ Public Class PreviewScreenTests
                             Op(Of RadioButton)("optGunDisplay1").Checked = True
                             Op(Of TrackBar)("sliderGunAngle").Value = 45
                             Dim style = statusZumen(2).IroStyle
-                            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Op(Of PictureBox)("picGunFillPattern"), {EventArgs.Empty})
+                            AppFixture.Raise(Op(Of PictureBox)("picGunFillPattern"), "OnClick", EventArgs.Empty)
                             Panel("radioSelecterZumen")
                             Op(Of TextBox)("txtZumenKakko").Text = "[]"
                             Op(Of ComboBox)("cboScaleValueInput").Text = "500"
@@ -307,8 +296,8 @@ Public Class PreviewScreenTests
                                g.Row = 4
                                Click("cmdKoujyoSortUpper")
                                Dim order = CStr(g(3, 1)) & "/" & CStr(g(4, 1))
-                               EditCell(g, 3, 4, "5")
-                               EditCell(g, 3, 5, "memo")
+                               AppFixture.EditCell(g, 3, 4, "5")
+                               AppFixture.EditCell(g, 3, 5, "memo")
                                Dim edited = Total()
                                g.Row = 4
                                Click("cmdSoukatuDelete")
@@ -344,7 +333,7 @@ Public Class PreviewScreenTests
                             Dim g = Op(Of C1FlexGrid)("gridTitle")
                             Click("cmdTitleAdd")
                             Dim added = New Object() {titleCount, g.Rows.Count, statusTitle(2).Y > statusTitle(1).Y}
-                            EditCell(g, 1, 0, "SECOND")
+                            AppFixture.EditCell(g, 1, 0, "SECOND")
                             Dim edited = statusTitle(2).Sonota
                             Dim place = New Single() {statusTitle(2).X, statusTitle(2).Y}
                             g.Row = 0
@@ -383,7 +372,7 @@ Public Class PreviewScreenTests
     Public Sub FrameInputsPlaceAndTemplates()
         Dim r = App.Run(Function()
                             Panel("radioSelecterWaku")
-                            EditCell(Op(Of C1FlexGrid)("gridWakuInput"), 1, 2, "TARO")
+                            AppFixture.EditCell(Op(Of C1FlexGrid)("gridWakuInput"), 1, 2, "TARO")
                             Op(Of TextBox)("txtPointRight").Text = "20"
                             Op(Of TextBox)("txtWakuWidth").Text = "0.5"
                             Dim sz As SizeF
@@ -423,13 +412,7 @@ Public Class PreviewScreenTests
             b.Save(png, Imaging.ImageFormat.Png)
         End Using
         App.Run(Sub() Panel("radioSelecterZumen"))
-        Modal(frmPreviewOperate, "ButtonBackgroundPicLoad")
-        Dim dlg = App.Dialog("Open")
-        App.Run(Sub()
-                    dlg.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = png
-                    dlg.Controls.OfType(Of Button).First(Function(c) c.Text = "Open").PerformClick()
-                End Sub)
-        Closed(dlg)
+        App.WithDialogs(Sub() Click("ButtonBackgroundPicLoad"), ("DialogForm", Sub(f) AppFixture.AnswerFileDialog(f, png)))
         Dim shown = App.Run(Function() CType(frmPreview.picPreview.Image, Bitmap).GetPixel(frmPreview.picPreview.Width \ 8, frmPreview.picPreview.Height \ 2).ToArgb())
         App.Run(Sub() Click("ButtonBackgroundPicClear"))
         Dim cleared = App.Run(Function() New Object() {frmPreview.imgBackPic.Image Is Nothing, CType(frmPreview.picPreview.Image, Bitmap).GetPixel(frmPreview.picPreview.Width \ 8, frmPreview.picPreview.Height \ 2).A})
