@@ -29,7 +29,8 @@ Friend Class FormMain
 		End If
 		' No is the default button, so pressing Enter never discards edits. Answering No cancels
 		' before any child form is disposed.
-		If MsgBox(spMessage, MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) = MsgBoxResult.No Then
+		'Mono では Esc や閉じるボタンが Cancel を返すので、Yes のときだけ進む
+		If MsgBox(spMessage, MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) <> MsgBoxResult.Yes Then
 			e.Cancel = True
 			Exit Sub
 		End If

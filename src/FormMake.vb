@@ -951,9 +951,10 @@ ErrorHandler:
         If geAddSankaku = genumAddSankaku.ePointMode Then Exit Sub
 
         ' Asks before discarding the drawing; No is the default button.
+        'Mono では Esc や閉じるボタンが Cancel を返すので、Yes のときだけ進む
         If sankakuCount(sankakuGunCount + 1) > 0 Then
             If MsgBox("編集中の図面を破棄して、新しい図面ファイルを作成します。" & vbCrLf & vbCrLf & _
-                            "よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) = MsgBoxResult.No Then Exit Sub
+                            "よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) <> MsgBoxResult.Yes Then Exit Sub
         End If
 
         Call InitAll() ' 初期化

@@ -372,7 +372,7 @@ L1:
         HyouSet(HyouKazu)
         gbFormResized = False
 
-        gridMenseki(gridMenseki.Row, gridMenseki.Col) = msBeofreTextMenseki
+        gridMenseki(e.Row, e.Col) = msBeofreTextMenseki
         SankakuTemp = Nothing
 
         If Err.Number <> 0 Then

@@ -545,7 +545,14 @@ Keeeeeeeep_it:
     End Sub
 
     Friend Sub ErrorShori(ByVal Basho As String)
+        '呼び出し元のエラーは On Error Resume Next で消えるので、控えてから戻す
+        Dim nErrNumber As Integer = Err.Number
+        Dim sErrDescription As String = Err.Description
+        Dim sErrSource As String = Err.Source
         On Error Resume Next
+        Err.Number = nErrNumber
+        Err.Description = sErrDescription
+        Err.Source = sErrSource
 
         Dim log_FileName As String
         Dim log_FileNum As Integer

@@ -31,7 +31,8 @@ Partial Module mdlSankaku
         '追加読み込みの時
         If Not bDontCheckEdited AndAlso sankakuCount(2) > 0 AndAlso gbEdited Then
             'MsgBox置換 2020/11/10
-            If MsgBox("編集中の図面を破棄して図面ファイルを開きます。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) = MsgBoxResult.No Then Return False
+            'Mono では Esc や閉じるボタンが Cancel を返すので、Yes のときだけ進む
+            If MsgBox("編集中の図面を破棄して図面ファイルを開きます。よろしいですか？", MsgBoxStyle.YesNo Or MsgBoxStyle.DefaultButton2, gsMessageboxTitle) <> MsgBoxResult.Yes Then Return False
         End If
 
 

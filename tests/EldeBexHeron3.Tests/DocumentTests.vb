@@ -71,10 +71,12 @@ Public Class DocumentTests
     <Fact>
     Public Sub NewAsksWhileThereAreTrianglesThenClearsToAnUntitledDocument()
         MakeTwoTriangles()
-        App.Answer(DialogResult.No)
+        ' Escape on the Yes/No prompt (Cancel here) keeps the drawing, as No does.
+        App.Answer(DialogResult.Cancel)
         Click("cmdFunctionFileNew")
         Assert.Equal({"編集中の図面を破棄して、新しい図面ファイルを作成します。" & vbCrLf & vbCrLf & "よろしいですか？"}, App.Messages)
         Assert.Equal(TwoTriangles, AreaTable())
+        Assert.Equal(2, App.Run(Function() sankakuCount(2)))
 
         App.Answer(DialogResult.Yes)
         Click("cmdFunctionFileNew")
@@ -222,7 +224,7 @@ Public Class DocumentTests
     End Sub
 
     <Fact>
-    Public Sub ExitAsksFirstAndKeepsEverythingOnNo()
+    Public Sub ExitAndOpenAskFirstAndKeepEverythingUnlessYes()
         App.NewDocument()
         App.Answer(DialogResult.No)
         Click("cmd3ButtonC")
@@ -231,9 +233,14 @@ Public Class DocumentTests
         ' A cancelled save leaves the drawing marked as edited.
         MakeTwoTriangles()
         ClickWithFile("cmdFunctionFileSave", Nothing)
-        App.Answer(DialogResult.No)
+        Dim sText = Path.Combine(mDir, "text.he2")
+        File.WriteAllText(sText, "not a document")
+        App.Answer(DialogResult.Cancel)
         App.Run(Sub() frmMain.Close())
-        Assert.StartsWith("編集中の図面を破棄して、", Assert.Single(App.Messages))
+        ClickWithFile("cmdFunctionFileLoad", sText)
+        Assert.Equal(2, App.Messages.Count)
+        Assert.StartsWith("編集中の図面を破棄して、", App.Messages(0))
+        Assert.Equal("編集中の図面を破棄して図面ファイルを開きます。よろしいですか？", App.Messages(1))
         Assert.True(App.Run(Function() frmMain.Visible AndAlso frmMakeOperate.Visible))
         Assert.Equal(TwoTriangles, AreaTable())
         ' The input panel still follows the object-size setting.

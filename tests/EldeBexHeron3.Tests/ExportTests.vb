@@ -109,7 +109,7 @@ Public Class ExportTests
     ''' <summary>
     ''' A target that cannot be written (a folder of that name, made once the save dialog has
     ''' taken the name): the PDF writer says it is in use and Cancel gives up; the DXF writer
-    ''' fails on it. Neither remembers the path.
+    ''' reports the error and logs it. Neither remembers the path.
     ''' </summary>
     <Fact>
     Public Sub TargetThatCannotBeWrittenIsLeftAlone()
@@ -126,7 +126,9 @@ Public Class ExportTests
                 Assert.StartsWith("保存先のファイルが使用中で保存できません。", App.Messages(0))
                 Assert.Equal("ファイル出力を中止します。", App.Messages(1))
             Else
-                Assert.Empty(App.Messages)
+                Assert.Contains("発生場所：ClassFileSaveDxf-FileSave", Assert.Single(App.Messages))
+                Assert.Contains("ClassFileSaveDxf-FileSave", File.ReadAllText(gsAppPath & ErrorFile))
+                File.Delete(gsAppPath & ErrorFile)
             End If
         Next
     End Sub

@@ -326,6 +326,18 @@ Public Class MakeScreenTests
         Assert.Equal("False False 4", kept)
     End Sub
     <Fact>
+    Public Sub AreaTableEditThatMakesNoTriangleIsPutBackInItsOwnCell()
+        FirstTriangle("5", "3", "4")
+        NextTriangle(3, "4", "5")
+        App.Answer(DialogResult.OK)
+        App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 2, 2, "100"))
+        ' The old text goes back into the edited cell, not into row 1.
+        Assert.Equal("(1)|5.00|3.00|4.00|6.00|", Cells("gridMenseki", 1))
+        Assert.Equal("(2)|3.00|4.00|5.00|6.00|", Cells("gridMenseki", 2))
+        Assert.Equal({"三角形 (2) は、3.00m,100.00m,5.00mでは作成できません。" & vbCrLf & "変更を図面に反映しません。" & vbCrLf & "すべての数値を変更前の状態に戻します。"}, App.Messages)
+    End Sub
+
+    <Fact>
     Public Sub DrawingListAddsChoosesAndDeletesDrawings()
         FirstTriangle("5", "3", "4")
         NextTriangle(3, "4", "5")
