@@ -197,6 +197,19 @@ Public Class AppFixture
         Answer(DialogResult.OK)
     End Sub
 
+    ''' <summary>A new document whose first triangle is entered on the start panel (base, red side, blue side; red side up).</summary>
+    Public Sub FirstTriangle(teihen As String, aka As String, ao As String)
+        NewDocument()
+        Run(Sub()
+                Ctl(Of Button)(frmMakeOperate, "cmd3ButtonA").PerformClick()
+                Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueTeihen").Text = teihen
+                Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueAka").Text = aka
+                Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueAo").Text = ao
+                Ctl(Of Button)(frmMakeOperate, "cmdInputStartValueOK").PerformClick()
+                Ctl(Of Button)(frmMakeOperate, "cmdInputStartValueRed").PerformClick()
+            End Sub)
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             Run(Sub()

@@ -32,22 +32,9 @@ Public Class DocumentTests
         App.WithDialogs(Sub() Op(Of Button)(name).PerformClick(), ("DialogForm", Sub(f) AppFixture.AnswerFileDialog(f, sPath)))
     End Sub
 
-    ''' <summary>A new document whose first triangle is entered on the start panel (red side up).</summary>
-    Private Sub StartDrawing(sTeihen As String, sAka As String, sAo As String)
-        App.NewDocument()
-        App.Run(Sub()
-                    Op(Of Button)("cmd3ButtonA").PerformClick()
-                    Op(Of TextBox)("txtInputStartValueTeihen").Text = sTeihen
-                    Op(Of TextBox)("txtInputStartValueAka").Text = sAka
-                    Op(Of TextBox)("txtInputStartValueAo").Text = sAo
-                    Op(Of Button)("cmdInputStartValueOK").PerformClick()
-                    Op(Of Button)("cmdInputStartValueRed").PerformClick()
-                End Sub)
-    End Sub
-
     ''' <summary>Two triangles through the input panel: 10/8/6, then 7/5 on its last side, 摘要 "North yard".</summary>
     Private Sub MakeTwoTriangles()
-        StartDrawing("10", "8", "6")
+        App.FirstTriangle("10", "8", "6")
         App.Run(Sub()
                     frmMake.BranchOperation(Keys.Enter, 0)
                     Op(Of TextBox)("txtAka").Text = "7"
@@ -194,7 +181,7 @@ Public Class DocumentTests
                 End Sub)
         Dim sFile = Path.Combine(mDir, "lot.he2")
         ClickWithFile("cmdFunctionFileSave", sFile)
-        StartDrawing("3", "4", "5")
+        App.FirstTriangle("3", "4", "5")
         App.Run(Sub() Op(Of RadioButton)("radioSelecterGunList").Checked = True)
 
         ' OK on the list as it opens adds its first drawing.

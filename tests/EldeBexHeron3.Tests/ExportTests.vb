@@ -144,14 +144,8 @@ Public Class ExportTests
 
     ''' <summary>The two triangles on the drawing-input screen, then the print layout with every part shown and the title set.</summary>
     Private Sub MakeSheet()
-        App.NewDocument()
+        App.FirstTriangle("10", "8", "6")
         App.Run(Sub()
-                    AppFixture.Ctl(Of Button)(frmMakeOperate, "cmd3ButtonA").PerformClick()
-                    AppFixture.Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueTeihen").Text = "10"
-                    AppFixture.Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueAka").Text = "8"
-                    AppFixture.Ctl(Of TextBox)(frmMakeOperate, "txtInputStartValueAo").Text = "6"
-                    AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdInputStartValueOK").PerformClick()
-                    AppFixture.Ctl(Of Button)(frmMakeOperate, "cmdInputStartValueRed").PerformClick()
                     ' the next triangle on the selected side (Enter, as a click on it)
                     frmMake.BranchOperation(Keys.Enter, 0)
                     AppFixture.Ctl(Of TextBox)(frmMakeOperate, "txtAka").Text = "5"

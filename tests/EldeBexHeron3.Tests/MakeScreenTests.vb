@@ -75,17 +75,6 @@ Public Class MakeScreenTests
                        End Function)
     End Function
 
-    ''' <summary>A new document with a first triangle from the start panel: base, red side, blue side.</summary>
-    Private Sub FirstTriangle(teihen As String, aka As String, ao As String)
-        App.NewDocument()
-        App.Run(Sub()
-                    Click("cmd3ButtonA")
-                    SetText("txtInputStartValueTeihen", teihen, "txtInputStartValueAka", aka, "txtInputStartValueAo", ao)
-                    Click("cmdInputStartValueOK")
-                    Click("cmdInputStartValueRed")
-                End Sub)
-    End Sub
-
     ''' <summary>Types each set of values into the boxes, presses OK and keeps the message shown; then the mode and triangle count.</summary>
     Private Shared Function Refusals(boxes As String(), ok As String, message As String, sets As String()()) As List(Of String)
         Dim said As New List(Of String)
@@ -113,7 +102,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub FirstTriangleIsDrawnNumberedAndEntersTheAreaTable()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Assert.Equal(FormMakeOperate.genumShowMode.eNormal, App.Run(Function() frmMakeOperate.geShowMode))
         Assert.Equal("(1)|5.00|3.00|4.00|6.00|", Cells("gridMenseki", 1))
         Assert.Equal("総面積(㎡) 6.00", Total())
@@ -138,7 +127,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub NextTriangleOnASideHasThatSideAsItsBaseAndTheShiftMovesItsEnd()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Dim edge = App.Run(Function()
                                Dim i = EdgeOf(3)
                                Return New Decimal() {Hen(i).x1, Hen(i).y1, Hen(i).x2, Hen(i).y2}
@@ -175,7 +164,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub ImpossibleNextTriangleIsRefused()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Dim said = App.Run(Function()
                                PickEdge(3)
                                Return Refusals({"txtAka", "txtAo"}, "cmdInputSankakuValueOK", "lblInputSankakuValueNG", {({"1", "1"}), ({"2000", "4"}), ({"0", "4"}), ({"", "4"})})
@@ -186,7 +175,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub TriangleFromAPointPickedOnTheDrawing()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         App.Run(Sub()
                     PickEdge(3)
                     Click("cmdPoint")
@@ -199,7 +188,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub ReverseDeleteLastAndUndo()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         NextTriangle(3, "4.5", "4")
         Dim apex = App.Run(Function() Sankaku(2).x3 & "," & Sankaku(2).y3)
         App.Run(Sub() Click("cmdFunctionReverse"))
@@ -212,13 +201,13 @@ Public Class MakeScreenTests
         Assert.Equal(2, App.Run(Function() sankakuCount(2)))
         Assert.Equal("(2)|3.00|4.00|4.50|5.88|", Cells("gridMenseki", 2))
         ' A lone triangle swaps its red and blue sides on the same base.
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         App.Run(Sub() Click("cmdFunctionReverse"))
         Assert.Equal("1.8,2.4 (1)|5.00|4.00|3.00|6.00|", App.Run(Function() Math.Round(Sankaku(1).x3, 2) & "," & Math.Round(Sankaku(1).y3, 2)) & " " & Cells("gridMenseki", 1))
     End Sub
     <Fact>
     Public Sub ZoomButtonsWheelDragAndAutoZoom()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Dim seen = App.Run(Function()
                                Dim s As New List(Of Double)
                                C(Of RadioButton)("radioSelecterSetting").PerformClick()
@@ -275,7 +264,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub ScaleDisplayIsDrawnAndRemoved()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Dim before = App.Run(Function() ScaleArea())
         App.Run(Sub() Click("cmdFunctionShowScale"))
         Assert.True(App.Run(Function() frmMake.gbShowScale AndAlso ScaleArea() > before + 100))
@@ -284,7 +273,7 @@ Public Class MakeScreenTests
     End Sub
     <Fact>
     Public Sub AreaTableEditsRecomputeTheTrianglesAndTheTotal()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         NextTriangle(3, "4", "5")
         App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 1, 2, "3.5"))
         ' Side b of triangle 1 becomes 3.5, and triangle 2 stands on it: (5, 3.5, 4) and (3.5, 4, 5).
@@ -305,7 +294,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub AreaTableRefusesValuesOutOfRange()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         App.Answer(DialogResult.OK)
         Dim kept = App.Run(Function()
                                Dim g = C(Of C1FlexGrid)("gridMenseki")
@@ -327,7 +316,7 @@ Public Class MakeScreenTests
     End Sub
     <Fact>
     Public Sub AreaTableEditThatMakesNoTriangleIsPutBackInItsOwnCell()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         NextTriangle(3, "4", "5")
         App.Answer(DialogResult.OK)
         App.Run(Sub() AppFixture.EditCell(C(Of C1FlexGrid)("gridMenseki"), 2, 2, "100"))
@@ -339,7 +328,7 @@ Public Class MakeScreenTests
 
     <Fact>
     Public Sub DrawingListAddsChoosesAndDeletesDrawings()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         NextTriangle(3, "4", "5")
         Dim edges = Function() App.Run(Function() henCount(2) & " " & String.Join(",", Enumerable.Range(0, 4).Select(Function(i) Hen(i).x1 & ";" & Hen(i).y1 & ";" & Hen(i).x2 & ";" & Hen(i).y2)))
         Dim before = edges()
@@ -381,7 +370,7 @@ Public Class MakeScreenTests
     End Sub
     <Fact>
     Public Sub DisplaySettingsShowTheCurrentValuesAndChangeTheDrawing()
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Dim shown = App.Run(Function()
                                 C(Of RadioButton)("radioSelecterSetting").PerformClick()
                                 Return String.Join("|", C(Of ComboBox)("cboFontSize").Text, C(Of CheckBox)("chkFontBold").Checked, C(Of ComboBox)("cboZumenName").Text,
@@ -429,14 +418,14 @@ Public Class MakeScreenTests
         Assert.Equal(2, App.Messages.Count)
         Assert.StartsWith("図面入力画面の表示の初期値として設定を保存しました。", App.Messages(0))
         Assert.Equal("12|1|1|1|1|1|1|[]", String.Join("|", {"FontSize", "FontBold", "FontItalic", "FontStrikethrough", "FontUnderline", "ZumenName", "ZumenHen", "ZumenKakko"}.Select(Function(k) GetXmlSettingStr(gsSettingPath, "Zumen", k))))
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         Assert.Equal("[A]|12|True", App.Run(Function() Sankaku(1).Bangou0 & "|" & statusInput.FontSize & "|" & statusInput.FontUnderline))
         File.WriteAllBytes(gsSettingPath, mSetting)
         App.NewDocument()
     End Sub
     <Fact>
     Public Sub OtherSettingsRoundLengthsAndAreasAndAreSaved()
-        FirstTriangle("5", "3", "4.1234")
+        App.FirstTriangle("5", "3", "4.1234")
         Assert.Equal("(1)|5.00|3.00|4.12|6.18|", Cells("gridMenseki", 1))
         App.WithDialogs(Sub() Click("cmdFunctionSetting"),
                         ("FormDialogSetting", Sub(dialog)
@@ -478,7 +467,7 @@ Public Class MakeScreenTests
         Assert.Equal({"三角形を作成もしくは読込してください。"}, App.Messages)
         Assert.Equal("eInput True", App.Run(Function() geShowForm.ToString() & " " & AppFixture.Ctl(Of RadioButton)(frmSwitch, "radioSwitchInput").Checked))
 
-        FirstTriangle("5", "3", "4")
+        App.FirstTriangle("5", "3", "4")
         frmMain.BeginInvoke(New Action(Sub() AppFixture.Ctl(Of RadioButton)(frmSwitch, "radioSwitchPreview").PerformClick()))
         ' The first visit lays the sheet out and asks for the paper.
         Dim shown = ""
