@@ -152,27 +152,29 @@ Namespace C1.Win.C1FlexGrid
         Public Property Sort As SortFlags
     End Class
 
-    Public Class RowCollection
-        Private ReadOnly _grid As C1FlexGrid
-        Friend ReadOnly List As New List(Of Row)
+    ''' <summary>What the row and the column collections share: the lines, the header count and the count.</summary>
+    Public MustInherit Class LineCollection(Of T)
+        Protected ReadOnly _grid As C1FlexGrid
+        Private ReadOnly _isRows As Boolean
+        Friend ReadOnly List As New List(Of T)
         Private _fixed As Integer = 1
-        Private _defaultSize As Integer = 18
 
-        Friend Sub New(grid As C1FlexGrid)
+        Friend Sub New(grid As C1FlexGrid, isRows As Boolean)
             _grid = grid
+            _isRows = isRows
         End Sub
 
-        ''' <summary>Growing appends empty rows; shrinking drops the last rows with their cells.</summary>
+        ''' <summary>Growing appends empty lines; shrinking drops the last lines with their cells.</summary>
         Public Property Count As Integer
             Get
                 Return List.Count
             End Get
             Set(value As Integer)
-                _grid.SetCount(True, value)
+                _grid.SetCount(_isRows, value)
             End Set
         End Property
 
-        ''' <summary>The number of leading header rows (1 unless set).</summary>
+        ''' <summary>The number of leading header lines (1 unless set).</summary>
         Public Property Fixed As Integer
             Get
                 Return _fixed
@@ -183,6 +185,21 @@ Namespace C1.Win.C1FlexGrid
                 _grid.LayoutChanged()
             End Set
         End Property
+
+        Default Public ReadOnly Property Item(index As Integer) As T
+            Get
+                Return List(index)
+            End Get
+        End Property
+    End Class
+
+    Public Class RowCollection
+        Inherits LineCollection(Of Row)
+        Private _defaultSize As Integer = 18
+
+        Friend Sub New(grid As C1FlexGrid)
+            MyBase.New(grid, True)
+        End Sub
 
         Public Property DefaultSize As Integer
             Get
@@ -192,55 +209,19 @@ Namespace C1.Win.C1FlexGrid
                 _defaultSize = Math.Max(1, value) : _grid.LayoutChanged()
             End Set
         End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Row
-            Get
-                Return List(index)
-            End Get
-        End Property
     End Class
 
     Public Class ColumnCollection
+        Inherits LineCollection(Of Column)
         Implements IEnumerable(Of Column)
-        Private ReadOnly _grid As C1FlexGrid
-        Friend ReadOnly List As New List(Of Column)
-        Private _fixed As Integer = 1
         Friend DefaultSize As Integer = 90
 
         Friend Sub New(grid As C1FlexGrid)
-            _grid = grid
+            MyBase.New(grid, False)
         End Sub
 
-        ''' <summary>Growing appends empty columns; shrinking drops the last columns and their cells.</summary>
-        Public Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-            Set(value As Integer)
-                _grid.SetCount(False, value)
-            End Set
-        End Property
-
-        ''' <summary>The number of leading header columns.</summary>
-        Public Property Fixed As Integer
-            Get
-                Return _fixed
-            End Get
-            Set(value As Integer)
-                _fixed = Math.Max(0, value)
-                If List.Count < _fixed Then Count = _fixed
-                _grid.LayoutChanged()
-            End Set
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As Column
-            Get
-                Return List(index)
-            End Get
-        End Property
-
         ''' <summary>The column with this Name, or Nothing.</summary>
-        Default Public ReadOnly Property Item(name As String) As Column
+        Default Public Overloads ReadOnly Property Item(name As String) As Column
             Get
                 Return List.Find(Function(c) c.Name = name)
             End Get
