@@ -363,7 +363,7 @@ L0:
         Dim fnstyle As FontStyle
         fnstyle = FontStyle.Regular
         px = gwPrintHoseiX
-        py = gwPrintHoseiX
+        py = gwPrintHoseiY
         If statusZumen(ZumNum).FontStrikethrough Then fnstyle = fnstyle Or FontStyle.Strikeout
         If statusZumen(ZumNum).FontBold Then fnstyle = fnstyle Or FontStyle.Bold
         If statusZumen(ZumNum).FontItalic Then fnstyle = fnstyle Or FontStyle.Italic
@@ -814,9 +814,6 @@ L0:
         Next
 
 L0:
-        If p IsNot Nothing Then p.Dispose()
-        If b IsNot Nothing Then b.Dispose()
-        If ft IsNot Nothing Then ft.Dispose()
         'エラー登録
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicScale")
@@ -824,6 +821,9 @@ L0:
             ' failed.
             Resume Next
         End If
+        If p IsNot Nothing Then p.Dispose()
+        If b IsNot Nothing Then b.Dispose()
+        If ft IsNot Nothing Then ft.Dispose()
 
     End Sub
     ''' <summary>
@@ -934,14 +934,14 @@ L0:
         Next
 
 L0:
-        If p IsNot Nothing Then p.Dispose()
-        If b IsNot Nothing Then b.Dispose()
-        If ft IsNot Nothing Then ft.Dispose()
         'エラー登録
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicWaku")
             Resume Next
         End If
+        If p IsNot Nothing Then p.Dispose()
+        If b IsNot Nothing Then b.Dispose()
+        If ft IsNot Nothing Then ft.Dispose()
 
     End Sub
 
@@ -972,6 +972,8 @@ L0:
             If statusTitle(i).FontItalic Then fntsty = fntsty Or FontStyle.Italic
             If statusTitle(i).FontUnderline Then fntsty = fntsty Or FontStyle.Underline
 
+            If ft IsNot Nothing Then ft.Dispose()
+            If b IsNot Nothing Then b.Dispose()
             ft = New Font(statusTitle(i).FontName, size, fntsty)
             b = New SolidBrush(ColorTranslator.FromOle(statusTitle(i).FontColor))
 
@@ -985,14 +987,14 @@ L0:
 
 L0:
 
-        If p IsNot Nothing Then p.Dispose()
-        If b IsNot Nothing Then b.Dispose()
-        If ft IsNot Nothing Then ft.Dispose()
         'エラー登録
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicTitle")
             Resume Next
         End If
+        If p IsNot Nothing Then p.Dispose()
+        If b IsNot Nothing Then b.Dispose()
+        If ft IsNot Nothing Then ft.Dispose()
 
     End Sub
 
@@ -1082,14 +1084,14 @@ L0:
 
 
 L0:
-        If b IsNot Nothing Then b.Dispose()
-        If ft IsNot Nothing Then ft.Dispose()
-
         'エラー登録
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicHoui")
             Resume Next
         End If
+
+        If b IsNot Nothing Then b.Dispose()
+        If ft IsNot Nothing Then ft.Dispose()
     End Sub
     ''' <summary>
     ''' Both DrawLine overloads remember the end point, so the two-coordinate overload can continue
