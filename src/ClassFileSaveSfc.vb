@@ -165,17 +165,6 @@ Public Class ClassFileSaveSfc
         WriteLine(sw, "width_feature('1.000000')")
         WriteLine(sw, "width_feature('1.400000')")
         WriteLine(sw, "width_feature('2.000000')")
-        ' These features go into every file whatever the drawing holds: a square 1000 units a
-        ' side, a triangle with a 1000-unit base and an apex 866.025404 above it (1000 x sqrt(3) /
-        ' 2), and a circle of radius 500.
-        WriteLine(sw, "line_feature('1','1','1','2','23842.608696','39061.956522','24842.608696','39061.956522')")
-        WriteLine(sw, "line_feature('1','1','1','2','24842.608696','39061.956522','24842.608696','38061.956522')")
-        WriteLine(sw, "line_feature('1','1','1','2','24842.608696','38061.956522','23842.608696','38061.956522')")
-        WriteLine(sw, "line_feature('1','1','1','2','23842.608696','38061.956522','23842.608696','39061.956522')")
-        WriteLine(sw, "line_feature('1','1','1','2','23778.043478','36479.347826','24778.043478','36479.347826')")
-        WriteLine(sw, "line_feature('1','1','1','2','23778.043478','36479.347826','24278.043478','37345.373230')")
-        WriteLine(sw, "line_feature('1','1','1','2','24778.043478','36479.347826','24278.043478','37345.373230')")
-        WriteLine(sw, "circle_feature('1','1','1','2','25978.617809','38570.809759','500.000000')")
         WriteLine(sw, "sfig_org_feature(\'-GLay-0-\','1')")
         WriteLine(sw, "sfig_locate_feature('0',\'-GLay-0-\','0.000000','0.000000','0.00000000000000','0.01000000000000','0.01000000000000')")
         ' The sheet is 841 by 594, the ISO A1 size in millimetres, whatever the printer paper is.
@@ -195,7 +184,7 @@ Public Class ClassFileSaveSfc
 #End Region
 #Region "SFCファイル作成：Entities：三角形"
     Private Sub SaveFileSfcSankaku(ByRef sw As IO.StreamWriter)
-        Dim paperHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * Convert.ToDouble(previewInputScale) / 1000.0#)
+        Dim paperHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * Convert.ToDouble(previewInputScale) / 1000.0# * 1000.0#)
         Dim fullWidth As Double = Convert.ToDouble(previewInputScale)
 
         Dim j As Integer = sankakuGunCount
@@ -589,7 +578,7 @@ L0:
         Dim drawHosei As Double = 1.0#
         Dim drawHosei1 As Double = 1.0#
 
-        If Retusu < 1 Or drawRowLp < 0 Or HyouPos(1).TotalWidth <= 0 Then Exit Sub
+        If Retusu < 1 Or drawRowLp < 0 Or HyouPos(HyouIndex).TotalWidth <= 0 Then Exit Sub
         ' At least three rows are needed. Item(0) is the header, Items 1 to Rows - 2 are body rows
         ' and Item(Rows - 1) is the total row.
         If drawRowLp < 3 Then Exit Sub
@@ -866,7 +855,7 @@ L0:
 
         If Err.Number Then
             ErrorShori("frmMake-DrawPicSCALE")
-            Resume Next
+            Exit Sub
         End If
     End Sub
 #End Region
@@ -916,7 +905,7 @@ L0:
 
         If Err.Number Then
             ErrorShori("frmMake-DrawPicHoui")
-            Resume Next
+            Exit Sub
         End If
     End Sub
 #End Region
@@ -989,7 +978,7 @@ L0:
 
         If Err.Number Then
             ErrorShori("frmMake-DrawPicWaku")
-            Resume Next
+            Exit Sub
         End If
     End Sub
 #End Region
@@ -1038,6 +1027,8 @@ L0:
                 ' the text's width. For example, a height of 5000 puts it 500 below.
                 SaveFileSfcLine(sw, "2TITLE", "CONTINUOUS", 7, drawTargetX, drawTargetY - (drawTextHeight / 10.0#), drawTargetX + dLen, drawTargetY - (drawTextHeight / 10.0#))
             End If
+            drawFont.Dispose()
+            drawBrush.Dispose()
         Next i
     End Sub
 #End Region
