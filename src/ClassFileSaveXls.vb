@@ -161,6 +161,11 @@ Public Class ClassFileSaveXls
             xlsBook.Dispose()
         End Using
 
+        If Err.Number <> 0 Then
+            Call ErrorShori("ClassFileSaveXls-FileSave")
+            Return ""
+        End If
+
         Dim nResult As Integer = MsgBox("処理が終了しました。" & vbCrLf &
                                         "作成したエクセルファイルを表示しますか？" & vbCrLf &
                                         vbCrLf &
