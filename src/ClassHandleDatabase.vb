@@ -324,20 +324,23 @@ Public Class ClassHandleDatabase
             ConnectionOpenProc()
             bCon = True
         End If
-        Using Cmd As New SQLiteCommand(sQuery, con)
-            '抽出結果をテーブルに格納する
-            Cmd.UpdatedRowSource() = UpdateRowSource.OutputParameters
-            ' Joins the pending transaction when there is one, so the statement commits or rolls
-            ' back with it.
-            If mSQLiteTransaction IsNot Nothing Then
-                Cmd.Transaction = mSQLiteTransaction
+        Try
+            Using Cmd As New SQLiteCommand(sQuery, con)
+                '抽出結果をテーブルに格納する
+                Cmd.UpdatedRowSource() = UpdateRowSource.OutputParameters
+                ' Joins the pending transaction when there is one, so the statement commits or rolls
+                ' back with it.
+                If mSQLiteTransaction IsNot Nothing Then
+                    Cmd.Transaction = mSQLiteTransaction
+                End If
+                Cmd.ExecuteNonQuery()
+            End Using
+        Finally
+            'オープンした場合はクローズ
+            If bCon = True Then
+                con.Close()
             End If
-            Cmd.ExecuteNonQuery()
-        End Using
-        'オープンした場合はクローズ
-        If bCon = True Then
-            con.Close()
-        End If
+        End Try
     End Sub
 
     'SQLiteDataAdapter作成
@@ -348,14 +351,13 @@ Public Class ClassHandleDatabase
         If con.State <> ConnectionState.Open Then
             ConnectionOpenProc()
         End If
-        Using Cmd As New SQLiteCommand()
-            Cmd.Connection = con
-            Cmd.CommandText = sQuery
-            If mSQLiteTransaction IsNot Nothing Then
-                Cmd.Transaction = mSQLiteTransaction
-            End If
-            Ada.SelectCommand = Cmd
-        End Using
+        Dim Cmd As New SQLiteCommand()
+        Cmd.Connection = con
+        Cmd.CommandText = sQuery
+        If mSQLiteTransaction IsNot Nothing Then
+            Cmd.Transaction = mSQLiteTransaction
+        End If
+        Ada.SelectCommand = Cmd
         newCon = con
         Return Ada
     End Function
@@ -400,13 +402,17 @@ Public Class ClassHandleDatabase
                         retry = -1
                     Catch ex2 As Exception When ex2.Message = "レコードは削除されています。"
                         retry -= 1
-                        con.Close()
-                        ConnectionOpenProc()
+                        If mSQLiteTransaction Is Nothing Then
+                            con.Close()
+                            ConnectionOpenProc()
+                        End If
                         Continue Do
                     Catch ex As Exception
                         retry -= 1
-                        con.Close()
-                        ConnectionOpenProc()
+                        If mSQLiteTransaction Is Nothing Then
+                            con.Close()
+                            ConnectionOpenProc()
+                        End If
                         Continue Do
                     End Try
                 End Using
@@ -1024,7 +1030,7 @@ Public Class ClassHandleDatabase
                 mAddCommand.Parameters.Add("@" & da.Columns(i).Caption, DbType.Int32)
                 mAddCommand.Parameters("@" & da.Columns(i).Caption).Value = 0
             Else
-                mAddCommand.Parameters.Add("@" & da.Columns(i).Caption, DbType.Byte)
+                mAddCommand.Parameters.Add("@" & da.Columns(i).Caption, DbType.Object)
                 mAddCommand.Parameters("@" & da.Columns(i).Caption).Value = ""
             End If
         Next
