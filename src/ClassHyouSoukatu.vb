@@ -68,9 +68,9 @@ Public Class ClassHyouSoukatu
             mnRows = value
             ReDim Preserve HyouTexts(mnRows - 1)
             If mnRows > nRowOld Then
-                ' Slot 0 already holds the instance made by Clear, so growth from 0 keeps it
+                ' Slot 0 may already hold the instance made by Clear, so growth from 0 keeps it
                 ' and starts creating at index 1.
-                If nRowOld = 0 Then nRowOld = 1
+                If nRowOld = 0 AndAlso HyouTexts(0) IsNot Nothing Then nRowOld = 1
                 For i = nRowOld To mnRows - 1
                     Hyou = New ClassHyouSoukatuDetail
                     HyouTexts(i) = Hyou
