@@ -162,6 +162,7 @@ Public Class ClassSankaku
 
         target.Zure1 = Me.Zure1
         target.Zure2 = Me.Zure2
+        target.Comment0 = Me.Comment0
         target.Comment1 = Me.Comment1
         target.Comment2 = Me.Comment2
         target.Bangou0 = Me.Bangou0
