@@ -858,6 +858,7 @@ Public Class ClassUndo
                     by = TryCast(Dt.Rows(1).Item("UndoData"), Byte())
                 Else
                     'Undoするものがないのための終了
+                    clsDbUndo.ConnectionClose()
                     Exit Sub
                 End If
             End Using
@@ -872,6 +873,7 @@ Public Class ClassUndo
                     by = TryCast(Dt.Rows(0).Item("UndoData"), Byte())
                 Else
                     'Undoするものがないのための終了
+                    clsDbUndo.ConnectionClose()
                     Exit Sub
                 End If
             End Using
@@ -885,6 +887,7 @@ Public Class ClassUndo
                     by = TryCast(Dt.Rows(0).Item("UndoData"), Byte())
                 Else
                     'Undoするものがないのための終了
+                    clsDbUndo.ConnectionClose()
                     Exit Sub
                 End If
             End Using
