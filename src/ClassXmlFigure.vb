@@ -201,6 +201,12 @@ Public Class ClassXmlFigure
             mclsLineData(i - 1).x2 = mclsLineData(i).x2
             mclsLineData(i - 1).y2 = mclsLineData(i).y2
             mclsLineData(i - 1).align = mclsLineData(i).align
+            mclsLineData(i - 1).x3 = mclsLineData(i).x3
+            mclsLineData(i - 1).y3 = mclsLineData(i).y3
+            mclsLineData(i - 1).x4 = mclsLineData(i).x4
+            mclsLineData(i - 1).y4 = mclsLineData(i).y4
+            mclsLineData(i - 1).fill = mclsLineData(i).fill
+            mclsLineData(i - 1).perLineWidth = mclsLineData(i).perLineWidth
         Next i
         LineCount = mnLineCount - 1
     End Sub
