@@ -117,7 +117,7 @@ Friend Class ClassXmlFigureDetail
     Private Function alignTextToIndex(ByVal s As String) As ContentAlignment
         ' The match ignores case. Any other code, including an empty one, falls back to
         ' TopLeft.
-        Select Case s.ToUpper
+        Select Case If(s, "").ToUpper
             Case "BC" : Return ContentAlignment.BottomCenter
             Case "BL" : Return ContentAlignment.BottomLeft
             Case "BR" : Return ContentAlignment.BottomRight
@@ -137,7 +137,7 @@ Friend Class ClassXmlFigureDetail
     ''' <param name="s"></param>
     ''' <returns></returns>
     Private Function fillTextToIndex(ByVal s As String) As Boolean
-        Select Case s.ToUpper
+        Select Case If(s, "").ToUpper
             ' Only "F", in either case, gives True; anything else gives False.
             Case "F" : Return True
         End Select
@@ -148,16 +148,23 @@ Friend Class ClassXmlFigureDetail
     ''' 出力分をカンマ区切り文字列で返す
     ''' </summary>
     Friend Function Output() As String
-        ' Output format is name;x1,y1,x2,y2[,x3,y3];align;width. Example: name "A", box
+        ' Output format is name;x1,y1,x2,y2[,x3,y3[,x4,y4]];align;width, with the fill flag
+        ' in place of align for lines. Example: name "A", box
         ' 1,2,3,4, MiddleCenter and width 1 give "A;1,2,3,4;MC;1".
         Dim s As String = name & ";"
         ' A third point at exactly (0,0) counts as absent and is not written.
         If x3 = 0 AndAlso y3 = 0 Then
             s &= String.Join(",", x1, y1, x2, y2) & ";"
-        Else
+        ElseIf x4 = 0 AndAlso y4 = 0 Then
             s &= String.Join(",", x1, y1, x2, y2, x3, y3) & ";"
+        Else
+            s &= String.Join(",", x1, y1, x2, y2, x3, y3, x4, y4) & ";"
         End If
-        s &= alignIndexToText(align) & ";"
+        If kind = genumsXmlFigureDetailKind.eLine Then
+            s &= If(fill, "F", "") & ";"
+        Else
+            s &= alignIndexToText(align) & ";"
+        End If
         s &= perLineWidth
         Return s
     End Function
