@@ -965,6 +965,17 @@ Friend Class FormDialogKoujyo
                             Else
                                 Exit For
                             End If
+                        Case "<>"
+                            If C - 2 >= 0 Then
+                                If ThatsNullNum(sStack(C - 2)) <> ThatsNullNum(sStack(C - 1)) Then
+                                    sStack(C - 2) = "-1"
+                                Else
+                                    sStack(C - 2) = "0"
+                                End If
+                                C = C - 1
+                            Else
+                                Exit For
+                            End If
                         Case Else
                             mbErrorFormula = True
                             Exit For
