@@ -432,7 +432,9 @@ Friend Class FormDialogVersion
 
             If res.StatusCode = System.Net.HttpStatusCode.OK Then
                 'HTTP GETによるwebの内容の取得
-                Call Me.SaveStreamToFile(res.GetResponseStream())
+                If Me.SaveStreamToFile(res.GetResponseStream()) = False Then
+                    Throw New System.IO.IOException()
+                End If
             End If
 
             res.Close()
@@ -597,7 +599,8 @@ Friend Class FormDialogVersion
             l = l + mtUpExe(i).nSize
             f = Me.DownLoadUpdateExe(mtUpExe(i).sName)
 
-            p = p + ThatsNullInt((l / t) * 80)
+            p = ThatsNullInt((l / t) * 80)
+            Call DispPer(p)
 
             If f = False Then Exit For
 
@@ -990,15 +993,21 @@ EndSub:
         Try
 
             Dim eEncoding As Encoding = System.Text.Encoding.GetEncoding("shift_jis")
-            Dim r As New System.IO.StreamReader(streamSource, eEncoding)
-            Dim w As New System.IO.StreamWriter(Heron3.gsAppPath & "Update\update.lst")
+            Using r As New System.IO.StreamReader(streamSource, eEncoding)
+                Using w As New System.IO.StreamWriter(Heron3.gsAppPath & "Update\update.lst")
 
-            w.Write(r.ReadToEnd)
-            w.Close()
-            r.Close()
+                    w.Write(r.ReadToEnd)
+                    w.Close()
+                    r.Close()
+
+                End Using
+            End Using
+
+            SaveStreamToFile = True
 
         Catch
 
+            SaveStreamToFile = False
             Err.Clear()
 
         End Try
