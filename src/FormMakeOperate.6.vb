@@ -101,7 +101,7 @@ Partial Friend Class FormMakeOperate
             .Item(line, cIdxMenseki) = RoundAreaText(TotleA)
             .Item(line, cIdxComment1) = ""
 
-            statusHyou(1).Menseki = TotleA
+            statusHyou(gnEditSankakuGunIndex - 1).Menseki = TotleA
 
             ' Setting Row raises RowColChange, which re-applies the editing rules for row 1. The
             ' flag is raised only around that assignment.
@@ -342,7 +342,7 @@ Partial Friend Class FormMakeOperate
         '状態表を更新
         gridMenseki(gridMenseki.Rows.Count - 1, 4) = RoundAreaText(TotleA)
         ' The recomputed total is stored in the status table under the edited group.
-        statusHyou(gnEditSankakuGunIndex).Menseki = TotleA
+        statusHyou(gnEditSankakuGunIndex - 1).Menseki = TotleA
 
         clsUndo.MakeUndoData()
 
