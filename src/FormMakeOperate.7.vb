@@ -433,6 +433,7 @@ Partial Friend Class FormMakeOperate
                 SetGridMenseki()
 
                 panelGunList.Visible = False
+                panelSetting.Visible = False
                 panelMenseki.Visible = True
                 If radioSelecterMenseki.Checked = False Then
                     ' Setting Checked raises CheckedChanged, and the flag stops that from calling
@@ -446,6 +447,7 @@ Partial Friend Class FormMakeOperate
                 SetGridGunList(False)
 
                 panelMenseki.Visible = False
+                panelSetting.Visible = False
                 panelGunList.Visible = True
                 If radioSelecterGunList.Checked = False Then
                     mbInitializing = True

@@ -407,6 +407,13 @@ Public Class MakeScreenTests
                                       C(Of ComboBox)("cboFontSize").Text = "1"
                                       Return statusInput.FontSize.ToString()
                                   End Function))
+        ' The area list takes the settings' place; then the settings again for the buttons below.
+        Assert.Equal("False|True", App.Run(Function()
+                                               C(Of RadioButton)("radioSelecterMenseki").PerformClick()
+                                               Dim panels = C(Of Control)("panelSetting").Visible & "|" & C(Of Control)("panelMenseki").Visible
+                                               C(Of RadioButton)("radioSelecterSetting").PerformClick()
+                                               Return panels
+                                           End Function))
 
         ' 初期値として保存 writes HeronSetting.xml, and the next start reads it back.
         App.Answer(DialogResult.OK)
