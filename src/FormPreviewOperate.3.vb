@@ -255,7 +255,9 @@ Partial Friend Class FormPreviewOperate
                 ' A new title goes below the previous one, 1.5 times that title's text height
                 ' lower. For example, Y 151 with a 4 mm height gives 157. The result then passes
                 ' through CheckMovePoint.
-                statusTitle(titleCount).Y = cloneUpperTitle.Y + CSng(GetTextHeightMM(cloneUpperTitle.Sonota, New Font(cloneUpperTitle.FontName, cloneUpperTitle.FontSize)) * 1.5)
+                Dim fntMeasure As New Font(cloneUpperTitle.FontName, cloneUpperTitle.FontSize)
+                statusTitle(titleCount).Y = cloneUpperTitle.Y + CSng(GetTextHeightMM(cloneUpperTitle.Sonota, fntMeasure) * 1.5)
+                fntMeasure.Dispose()
                 CheckMovePoint(statusTitle(titleCount).X, statusTitle(titleCount).Y)
                 cloneUpperTitle = Nothing
             End If
