@@ -421,6 +421,9 @@ Partial Friend Class FormPreviewOperate
 	Private Sub VScroll1_Change(ByVal sender As Object, ByVal e As System.EventArgs) Handles vscMenseki0.ValueChanged, vscMenseki1.ValueChanged, vscMenseki2.ValueChanged, vscMenseki3.ValueChanged, vscMenseki4.ValueChanged, vscMenseki5.ValueChanged, vscMenseki6.ValueChanged, vscMenseki7.ValueChanged
 		On Error Resume Next
 		Dim vscBar As VScrollBar = TryCast(sender, VScrollBar)
+		If vscBar.Value = 1 Then
+			Exit Sub
+		End If
 		Dim idx As Integer = GetVscrollIndexColWidth(vscBar)
 		Dim txtB As TextBox = GetTextboxColWidth(idx)
 		Dim mensekiSaidai As Decimal
