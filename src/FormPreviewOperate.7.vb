@@ -623,12 +623,12 @@ Partial Friend Class FormPreviewOperate
             End If
 
             If Not (statusRightBottom Is Nothing) Then
-                bChanged = (statusPoint.X <> szF.Width - ThatsNullNum(txtPointRight.Text)) OrElse (statusPoint.Y <> szF.Height - (ThatsNullNum(txtPointBottom.Text)))
+                bChanged = bChanged OrElse (statusRightBottom.X <> szF.Width - ThatsNullNum(txtPointRight.Text)) OrElse (statusRightBottom.Y <> szF.Height - (ThatsNullNum(txtPointBottom.Text)))
             End If
 
             If bChanged Then
                 '外枠操作時に用紙サイズを超えると無限ループになる不具合修正
-                If (szF.Width - ThatsNullNum(txtPointRight.Text)) > 0 Or
+                If (szF.Width - ThatsNullNum(txtPointRight.Text)) > 0 AndAlso
                     (szF.Height - ThatsNullNum(txtPointBottom.Text)) > 0 Then
 
                     Call UpdateFontData()
