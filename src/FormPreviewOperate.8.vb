@@ -177,7 +177,9 @@ Partial Friend Class FormPreviewOperate
                         If File.Exists(ThatsNull(.FileName)) = True Then
                             ' Image.FromFile keeps the file open for as long as the image is in
                             ' use.
+                            Dim oldBackPic As System.Drawing.Image = frmPreview.imgBackPic.Image
                             frmPreview.imgBackPic.Image = System.Drawing.Image.FromFile(.FileName)
+                            If oldBackPic IsNot Nothing Then oldBackPic.Dispose()
 
                             Call frmPreview.ClearScreen()
                             Call frmPreview.RefreshPreview()
@@ -197,7 +199,9 @@ Partial Friend Class FormPreviewOperate
     Private Sub ButtonBackgroundPicClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonBackgroundPicClear.Click
         On Error Resume Next
 
+        Dim oldBackPic As System.Drawing.Image = frmPreview.imgBackPic.Image
         frmPreview.imgBackPic.Image = Nothing
+        If oldBackPic IsNot Nothing Then oldBackPic.Dispose()
         Call frmPreview.ClearScreen()
         Call frmPreview.RefreshPreview()
 
