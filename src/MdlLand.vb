@@ -142,7 +142,7 @@ Module MdlLand
             Round = Round(x, 3)
             ' Snaps to the nearest 0.05 by rounding twice the value to one place and halving it.
             ' For example, 1.23 becomes 2.46, then 2.5, then 1.25.
-            Round = Round(x * 2, 1)
+            Round = Round(Round * 2, 1)
             Round = Round(Round / 2, 2)
         End If
 
@@ -190,7 +190,7 @@ Module MdlLand
             RoundUp = Round(x, 3)
             ' Same 0.05 step, but the doubled value is rounded up. For example, 1.21 becomes 2.42,
             ' then 2.5, then 1.25, so any excess moves to the next 0.05.
-            RoundUp = RoundUp(x * 2, 1)
+            RoundUp = RoundUp(RoundUp * 2, 1)
             RoundUp = Round(RoundUp / 2, 2)
         End If
 
@@ -223,7 +223,7 @@ Module MdlLand
             RoundDown = Round(x, 3)
             ' Same 0.05 step using RoundDown on the doubled value. For example, 1.24 becomes 2.48,
             ' then 2.4, then 1.2.
-            RoundDown = RoundDown(x * 2, 1)
+            RoundDown = RoundDown(RoundDown * 2, 1)
             RoundDown = Round(RoundDown / 2, 2)
         End If
 
