@@ -202,11 +202,13 @@ Friend Class classHandleTextBoxNumeric
                 ' kaX ends as the 1-based separator position, or one past the end, less one for a
                 ' leading minus, so kaX - 1 is the integer digit count; "-12.5" gives 3.
                 If kaX <= 0 Then kaX = Len(OLDstr) + 1
+                Dim nSign As Integer = 0
                 If OLDstr.Length > 0 Then
-                    If OLDstr.Substring(0, 1) = "-" Then kaX -= 1
+                    If OLDstr.Substring(0, 1) = "-" Then nSign = 1
                 End If
+                kaX -= nSign
 
-                Dim cursorPos As Integer = If(mnType = 1, txt.SelectionStart, cbo.SelectionStart)
+                Dim cursorPos As Integer = If(mnType = 1, txt.SelectionStart, cbo.SelectionStart) - nSign
                 ' The caret position decides whether the digit lands in the integer or the
                 ' fraction part.
                 If cursorPos < kaX Then
@@ -222,7 +224,7 @@ Friend Class classHandleTextBoxNumeric
                         End If
                     End If
                 Else
-                    Dim ks As Integer = Len(OLDstr)
+                    Dim ks As Integer = Len(OLDstr) - nSign
                     ' Counts characters after the separator; without a minus, "12.34" gives 5 - 3
                     ' = 2, so Unit 2 refuses another.
                     If ks - kaX >= Unit Then TenKeyOnly = 0 Else TenKeyOnly = KeyAscii
@@ -233,8 +235,8 @@ Friend Class classHandleTextBoxNumeric
                 If Minus = True Then
                     If mnType = 1 Then
                         kaX = txt.SelectionStart
-                        If Left(OLDstr, 1) = "-" Then
-                            txt.Text = Right(OLDstr, Len(OLDstr) - 1)
+                        If Left(txt.Text, 1) = "-" Then
+                            txt.Text = Right(txt.Text, Len(txt.Text) - 1)
                             kaX -= 1
                         Else
                             txt.Text = "-" & txt.Text
@@ -243,8 +245,8 @@ Friend Class classHandleTextBoxNumeric
                         If kaX > 0 Then txt.SelectionStart = kaX
                     Else
                         kaX = cbo.SelectionStart
-                        If Left(OLDstr, 1) = "-" Then
-                            cbo.Text = Right(OLDstr, Len(OLDstr) - 1)
+                        If Left(cbo.Text, 1) = "-" Then
+                            cbo.Text = Right(cbo.Text, Len(cbo.Text) - 1)
                             kaX -= 1
                         Else
                             cbo.Text = "-" & cbo.Text

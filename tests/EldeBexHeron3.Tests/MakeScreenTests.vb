@@ -139,14 +139,25 @@ Public Class MakeScreenTests
         Assert.Equal(edge, App.Run(Function() New Decimal() {Sankaku(2).x1, Sankaku(2).y1, Sankaku(2).x2, Sankaku(2).y2}))
 
         ' 赤を青方向に 0.5: the panel shows the base 4.5 - 0.5 and the triangle stands on what is left.
+        ' Keys typed at the end of a shift below zero: a fourth decimal is taken, a fifth whole digit is not.
+        Dim taken As Boolean() = Nothing
         Dim shown = App.Run(Function()
                                 PickEdge(4.5)
                                 C(Of CheckBox)("chkAkaMove").Checked = True
+                                taken = {"-1.234", "-1234"}.Select(Function(t)
+                                                                      Dim box = C(Of TextBox)("txtAkaMove")
+                                                                      box.Text = t
+                                                                      box.SelectionStart = t.Length
+                                                                      Dim key As New KeyPressEventArgs("5"c)
+                                                                      AppFixture.Raise(box, "OnKeyPress", key)
+                                                                      Return Not key.Handled
+                                                                  End Function).ToArray()
                                 SetText("txtAkaMove", "0.5", "txtAka", "3", "txtAo", "5")
                                 Dim teihen = C(Of Label)("lblTeihen2").Text
                                 Click("cmdInputSankakuValueOK")
                                 Return teihen & " " & Sankaku(3).Akak
                             End Function)
+        Assert.Equal({True, False}, taken)
         Assert.Equal("4.00 0.5", shown)
         Assert.Equal("(3)|4.00|3.00|5.00|6.00|", Cells("gridMenseki", 3))
 
