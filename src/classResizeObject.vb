@@ -217,10 +217,11 @@ Friend Class ClassResizeObject
 
         '蜀阪そ繝・ヨnPer蛟的X
         If Me.imageListSize IsNot Nothing Then
-            ' Changing ImageSize on an ImageList clears its images, so the cloned originals are
+            ' The images are cleared after ImageSize is set, so the cloned originals are
             ' added back afterwards and scaled to the new size. Example: 16 x 16 at 125 gives 20 x
             ' 20.
             Me.imageListSize.SourceImageListControl.ImageSize = New Size(Me.imageListSize.Width * nPer * 0.01, Me.ImageListSize.Height * nPer * 0.01)
+            Me.imageListSize.SourceImageListControl.Images.Clear()
             For cnt As Integer = 0 To Me.imageOriginal.Length - 1
                 Me.imageListSize.SourceImageListControl.Images.Add(Me.imageOriginal(cnt))
             Next
