@@ -100,7 +100,7 @@ Module mdlMeasureText
     End Function
 
     Friend Function GetTextCorrectWidthInch(s As String, fnt As Font) As Double
-        Dim e As Single = canvas.VerticalResolution
+        Dim e As Single = canvas.HorizontalResolution
         If e <= 0 Then
             ' ------------------------------------------------------------------
             '   取得に失敗した場合、96 DPI と仮定する
@@ -288,13 +288,12 @@ Module mdlMeasureText
             If 0 <= left Then
                 Exit For
             End If
-            y -= 1
         Next y
         If left < 0 Then
             left = bottom
         End If
 
-        Return New Rectangle(top, bottom, right - top, left - bottom)
+        Return New Rectangle(top, bottom, right - top + 1, left - bottom + 1)
     End Function
 
     Friend Function GetTextLineHeight(fnt As Font) As Integer
@@ -432,6 +431,7 @@ Module mdlMeasureText
                 Dim ranges(0) As CharacterRange
                 ranges(0) = New CharacterRange(0, s.Length)
                 sf.SetMeasurableCharacterRanges(ranges)
+                sf.FormatFlags = sf.FormatFlags Or StringFormatFlags.NoWrap Or StringFormatFlags.NoClip
                 Dim area As RectangleF = New RectangleF(0, 0, 500, 250)
                 Dim regions As Region() = g.MeasureCharacterRanges(s, fnt, area, sf)
                 TextWidth = regions(0).GetBounds(g).Width

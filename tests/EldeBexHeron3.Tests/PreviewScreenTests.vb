@@ -346,6 +346,14 @@ Public Class PreviewScreenTests
                             Return New Object() {added(0), added(1), added(2), edited, titleCount, g.Rows.Count, statusTitle(1).Sonota, hit, gePrintStatus And 64}
                         End Function)
         Assert.Equal(New Object() {2, 2, True, "SECOND", 1, 1, "SECOND", genumSelectObjectKind.eNone, 0}, r)
+        ' A title wider than the 500-pixel measuring box is measured on one line: twice the text, twice the width.
+        Dim widths = App.Run(Function()
+                                 Using f As New Font(statusTitle(1).FontName, 12)
+                                     Dim s = New String("国"c, 30)
+                                     Return {GetTextWidthMM(s, f), GetTextWidthMM(s & s, f)}
+                                 End Using
+                             End Function)
+        Assert.InRange(widths(1) / widths(0), 1.95F, 2.05F)
     End Sub
 
     <Fact>
