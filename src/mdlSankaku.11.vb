@@ -29,6 +29,7 @@ Partial Module mdlSankaku
 
         '接続を開く
         pDB.ConnectionOpen("FileLoad")
+        Try
         sankakuGunCount = pDB.ExecuteScalarInteger("SELECT DataValue FROM Setting WHERE SettingName='SankakuGunCount'")
         ReDim Preserve sankakuCount(sankakuGunCount + 1)
         ReDim Preserve henCount(sankakuGunCount + 1)
@@ -349,8 +350,10 @@ Partial Module mdlSankaku
             statusHyou(0).Retusu = HyouKazu
         End If
 
+        Finally
         Call pDB.ConnectionClose("FileLoad", True)
         Call pDB.ConnectionDispose()
+        End Try
 
         If Err.Number <> 0 Then Err.Clear()
 
