@@ -27,8 +27,8 @@ Partial Module mdlSankaku
         Dim nHen As Integer
 
 
-        ' Errors are skipped and cleared at the end. bFileLoad is never set False, so the result
-        ' is True whatever fails.
+        ' Errors are skipped and cleared at the end. An error still set before closing makes the
+        ' result False.
         On Error Resume Next
 
 
@@ -236,6 +236,8 @@ Partial Module mdlSankaku
             Next rep
         End Using
 
+
+        If Err.Number <> 0 Then bFileLoad = False
 
         clsFile.ConnectionClose("FileLoad", True)
         clsFile.ConnectionDispose()
