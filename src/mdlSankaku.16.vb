@@ -435,7 +435,7 @@ Partial Module mdlSankaku
             Case genumStatusEtc.eScale
                 xmlId = "S" & nId.ToString
         End Select
-        xmlFigureTarget.XmlId = "W" & nId.ToString
+        xmlFigureTarget.XmlId = xmlId
         xmlFigureTarget.Title = GetXmlSettingStr(gsAppPath & "HeronZukei.xml", xmlId, "TITLE")
 
         Dim s As String
