@@ -297,6 +297,7 @@ Partial Module mdlSankaku
         Friend Sub Clone(ByRef target As gstructureSimpleFigure)
             On Error Resume Next
 
+            target.index = index
             target.x1 = x1
             target.x2 = x2
             target.y1 = y1
