@@ -254,9 +254,9 @@ Partial Module mdlSankaku
                     n = HyouKazu + 1
                 End If
 
-                ' This loop runs to HyouKazu + 1, so HyouKazu 4 writes Hyo2..Hyo5 as EtcId
+                ' This loop runs to n, HyouKazu + 1 capped at 99, so HyouKazu 4 writes Hyo2..Hyo5 as EtcId
                 ' 202..205.
-                For i = 2 To HyouKazu + 1
+                For i = 2 To n
                     With statusHyou(i)
                         aStr = (200 + i).ToString & "," & .X & "," & .Y & ",'" & ThatsNull(.Sonota) & "'," & (IIf(.FontBold, "1", "0")).ToString & "," & .IroOuter _
                                 & "," & (IIf(.FontItalic, "1", "0")).ToString & ",'" & ThatsNull(.FontName) & "'," & .FontSize & "," & (IIf(.FontStrikethrough, "1", "0")).ToString _
