@@ -191,6 +191,7 @@ Partial Friend Module mdlSankaku
         If Printing.PrinterSettings.InstalledPrinters.Count = 0 Then
             MsgBox("プリンターをセットアップしてから実行してください。", MsgBoxStyle.OkOnly, gsMessageboxTitle)
             System.Windows.Forms.Application.Exit()
+            Exit Sub
         End If
 
         FormSplash.Visible = False
@@ -605,7 +606,7 @@ Partial Friend Module mdlSankaku
         ' The document is built in a copy of the empty database template in the application
         ' folder. Only the finished copy replaces the chosen file, and the temporary file is
         ' removed at the end.
-        sTempFile = gsAppPath & Path.GetFileName(sFileNew)
+        sTempFile = gsAppPath & "~" & Path.GetFileName(sFileNew)
         If File.Exists(sTempFile) = True Then
             File.Delete(sTempFile)
             ' Waits briefly after deleting before the template is copied to the same name.

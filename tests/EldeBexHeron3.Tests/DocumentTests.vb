@@ -99,6 +99,12 @@ Public Class DocumentTests
         Dim texts = App.Run(Function() New String() {titleCount.ToString, statusTitle(1).Sonota, HyouKoujyo.Rows.ToString,
                                                      HyouKoujyo.Item(0).A & "=" & HyouKoujyo.Item(0).Total, gbEdited.ToString, frmMain.Text.Substring(frmMain.Text.IndexOf("["))})
         Assert.Equal({"1", "Oak plot", "1", "長方形(2×3)=6.00", "False", "[" & mDir & "\plot.he2]"}, texts)
+
+        ' Into the program's own folder, where the copy is built before it replaces the file.
+        Dim sAppFile = gsAppPath & "plot.he2"
+        ClickWithFile("cmdFunctionFileSave", sAppFile)
+        Assert.True(File.Exists(sAppFile))
+        File.Delete(sAppFile)
     End Sub
 
     <Fact>
