@@ -1284,7 +1284,7 @@ L0:
         'エラーチェック
         If Err.Number <> 0 Then
             ErrorShori("frmMake-DrawPicSCALE")
-            Resume Next
+            Exit Sub
         End If
 
 
@@ -1382,7 +1382,7 @@ L0:
         'エラーチェック
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicHoui")
-            Resume Next
+            Exit Sub
         End If
 
 
@@ -1515,7 +1515,7 @@ L0:
         'エラーチェック
         If Err.Number <> 0 Then
             Call ErrorShori("frmMake-DrawPicWaku")
-            Resume Next
+            Exit Sub
         End If
 
 

@@ -764,7 +764,7 @@ L0:
         If wakuFont IsNot Nothing Then wakuFont.Dispose()
         If Err.Number <> 0 Then
             ErrorShori("frmMake-DrawPicWaku")
-            Resume Next
+            Exit Sub
         End If
     End Sub
 
