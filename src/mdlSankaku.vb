@@ -488,7 +488,9 @@ Partial Friend Module mdlSankaku
         frmPreview.SetLocationInitialObjactWaku(sizeValue)
         frmPreview.ResetLocationWakuInit()
 
+        Dim oldBackPic As System.Drawing.Image = frmPreview.imgBackPic.Image
         frmPreview.imgBackPic.Image = Nothing
+        If oldBackPic IsNot Nothing Then oldBackPic.Dispose()
 
         gbInoutTriangleAutoZoom = True
         ' InitAll may run before the operate window exists, so the check box is updated only when
