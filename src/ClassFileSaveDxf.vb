@@ -383,11 +383,11 @@ Public Class ClassFileSaveDxf
         sw.Write("ENTITIES" & vbCrLf)
 
         '三角を印刷するかの判断
-        If (gePrintStatus And 1) = 1 Then
+        If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then
             '三角
             SaveFileDxfSankaku(sw)
         End If
-        If (gePrintStatus And 2) = 2 Then
+        If (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou Then
             '表
             Dim npLoopCount As Integer
             ' With HyouKazu = 0 there is one table per triangle group, otherwise HyouKazu - 1
@@ -404,19 +404,19 @@ Public Class ClassFileSaveDxf
             Next loopCount
             SaveFileDxfHyou(sw, HyouSoukatu, statusHyou(npLoopCount + 1).Retusu, statusHyou(npLoopCount + 1).X, statusHyou(npLoopCount + 1).Y, npLoopCount + 1)
         End If
-        If (gePrintStatus And 4) = 4 Then
+        If (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale Then
             'SCALE
             SaveFileDxfScale(sw)
         End If
-        If (gePrintStatus And 8) = 8 Then
+        If (gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui Then
             '方位記号
             SaveFileDxfHoui(sw)
         End If
-        If (gePrintStatus And 16) = 16 Then
+        If (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku Then
             '外枠
             SaveFileDxfWaku(sw)
         End If
-        If (gePrintStatus And 64) = 64 Then
+        If (gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle Then
             'タイトル
             SaveFileDxfTitle(sw)
         End If

@@ -139,7 +139,7 @@ Public Class ClassFileSavePdf
 
         'PDFへ出力
         '図面印字
-        If (gePrintStatus And 1) = 1 Then
+        If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then
             ' geShowForm is ePdf only while TriangleNameItiAll runs, then set to ePreview whatever
             ' it was before.
             geShowForm = genumTargetForm.ePdf
@@ -156,7 +156,7 @@ Public Class ClassFileSavePdf
         End If
 
         '表印字
-        If ((gePrintStatus And 2) = 2) Then
+        If ((gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou) Then
             Dim iHyouNum As Integer
             ' HyouKazu = 0 means one table per group, with the summary at index sankakuGunCount +
             ' 1. Otherwise HyouKazu - 1 tables are drawn and the summary takes index HyouKazu. For
@@ -177,7 +177,7 @@ Public Class ClassFileSavePdf
         End If
 
         '縮尺印字
-        If ((gePrintStatus And 4) = 4) Then
+        If ((gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale) Then
             ' DrawPicScale multiplies this value by 20, 50, 100 and 1000 for its labels. For
             ' example, previewInputScale 500 gives 0.5, and the labels read 10.0, 25.0, 50.0〔ｍ〕
             ' and 1:500.
@@ -185,17 +185,17 @@ Public Class ClassFileSavePdf
         End If
 
         '方位記号印字
-        If ((gePrintStatus And 8) = 8) Then
+        If ((gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui) Then
             DrawPicHoui(oPdf)
         End If
 
         '枠印字
-        If ((gePrintStatus And 16) = 16) Then
+        If ((gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku) Then
             DrawPicWaku(oPdf)
         End If
 
         'タイトル印字
-        If ((gePrintStatus And 64) = 64) Then
+        If ((gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle) Then
             DrawPicTitle(oPdf, 1)
         End If
 

@@ -545,7 +545,7 @@ L0:
             sngCircleSize = 10
             sngCircleSizeSelect = 12
 
-            If (gePrintStatus And 1) = 1 Then
+            If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then
                 dRev = 1 * gwConvertMmToInch * gr.DpiX * printPaperScale
 
                 '全図面
@@ -567,7 +567,7 @@ L0:
                 End Using
 
                 '三角文字
-                If (gePrintStatus And 128) = 128 Then
+                If (gePrintStatus And gnPrintStatusHen) = gnPrintStatusHen Then
                     Using brsh As System.Drawing.Brush = New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(RGB(200, 0, 0)))
                         ' The entry after the last group in sankakuCount serves as the triangle
                         ' total. Label handles are drawn in pixels (factor 1), because label
@@ -585,7 +585,7 @@ L0:
                 End If
             End If
 
-            If (gePrintStatus And 2) = 2 Then
+            If (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou Then
                 statusHyou(0).X = statusHyou(1).X + 10
                 statusHyou(0).Y = statusHyou(1).Y
 
@@ -617,26 +617,26 @@ L0:
 
             Using brsh As System.Drawing.Brush = New System.Drawing.SolidBrush(System.Drawing.ColorTranslator.FromOle(RGB(0, 255, 0)))
                 'スケール
-                If (gePrintStatus And 4) = 4 Then
+                If (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale Then
                     DrawCirclePer(gr, brsh, statusEtc(1).X, statusEtc(1).Y, sngCircleSizeSelect, dRev)
                 End If
 
                 '方位
-                If (gePrintStatus And 8) = 8 Then
+                If (gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui Then
                     DrawCirclePer(gr, brsh, statusEtc(2).X, statusEtc(2).Y, sngCircleSizeSelect, dRev)
                 End If
 
                 '枠
-                If (gePrintStatus And 16) = 16 Then
+                If (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku Then
                     DrawCirclePer(gr, brsh, statusEtc(3).X, statusEtc(3).Y, sngCircleSizeSelect, dRev)
                 End If
-                If (gePrintStatus And 16) = 16 Then
+                If (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku Then
                     DrawCirclePer(gr, brsh, statusEtc(4).X, statusEtc(4).Y, sngCircleSizeSelect, dRev)
                 End If
             End Using
 
             'タイトル
-            If (gePrintStatus And 64) = 64 Then
+            If (gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle Then
                 If titleCount > 0 Then
                     statusTitle(0).X = statusTitle(1).X + 10
                     statusTitle(0).Y = statusTitle(1).Y
@@ -939,12 +939,12 @@ L0:
             Dim nTo As Integer
 
             '図面
-            If (gePrintStatus And 1) = 1 Then
+            If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then
                 Call DrawPicSankaku(picPreview, previewViewScale, genumTargetForm.ePreview)
             End If
 
             '表
-            If (gePrintStatus And 2) = 2 Then
+            If (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou Then
                 ' nTo counts the detail tables; the summary is always entry nTo + 1, matching
                 ' DrawMovingPart and p_PrintPage.
                 If HyouKazu = 0 Then
@@ -961,22 +961,22 @@ L0:
             End If
 
             'スケール
-            If (gePrintStatus And 4) = 4 Then
+            If (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale Then
                 DrawPicScale(gr, statusEtc(1).X, statusEtc(1).Y, previewViewScale, 1, statusEtc(1).Angle, genumTargetForm.ePreview)
             End If
 
             '方位
-            If (gePrintStatus And 8) = 8 Then
+            If (gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui Then
                 DrawPicHoui(gr, 1, genumTargetForm.ePreview)
             End If
 
             '枠
-            If (gePrintStatus And 16) = 16 Then
+            If (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku Then
                 DrawPicWaku(gr, 1, genumTargetForm.ePreview)
             End If
 
             'タイトル
-            If (gePrintStatus And 64) = 64 Then
+            If (gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle Then
                 DrawPicTitle(gr, 1, 1, genumTargetForm.ePreview)
             End If
 
@@ -1094,7 +1094,7 @@ L0:
             GetSelectObjectStatus = genumSelectObjectKind.eAllZumen
         End If
 
-        If (gePrintStatus And 128) = 128 Then
+        If (gePrintStatus And gnPrintStatusHen) = gnPrintStatusHen Then
             '三角文字
 
             For i = 1 To Sankaku.Length - 1
@@ -1198,7 +1198,7 @@ L0:
         gwPrintHoseiY = CType(prnSetup.PageSettings.PrintableArea.Top * gwConvertInchToMm, Single)
 
         '図面
-        If (gePrintStatus And 1) = 1 Then
+        If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then
             For i = 1 To sankakuGunCount
                 ' The printer gets previewInputScale where the preview uses previewViewScale. X is
                 ' negated as in the preview.
@@ -1208,7 +1208,7 @@ L0:
         End If
 
         '表
-        If (gePrintStatus And 2) = 2 Then
+        If (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou Then
             If HyouKazu = 0 Then
                 nTo = sankakuGunCount
             Else
@@ -1222,22 +1222,22 @@ L0:
         End If
 
         'スケール
-        If (gePrintStatus And 4) = 4 Then
+        If (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale Then
             DrawPicScale(e.Graphics, statusEtc(1).X, statusEtc(1).Y, previewInputScale * 0.001, 1, statusEtc(1).Angle, genumTargetForm.ePrinter)
         End If
 
         '方位
-        If (gePrintStatus And 8) = 8 Then
+        If (gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui Then
             DrawPicHoui(e.Graphics, 1, genumTargetForm.ePrinter)
         End If
 
         '枠
-        If (gePrintStatus And 16) = 16 Then
+        If (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku Then
             DrawPicWaku(e.Graphics, 1, genumTargetForm.ePrinter)
         End If
 
         'タイトル
-        If (gePrintStatus And 64) = 64 Then
+        If (gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle Then
             DrawPicTitle(e.Graphics, 1, 1, genumTargetForm.ePrinter)
         End If
 

@@ -387,13 +387,13 @@ Partial Friend Class FormPreviewOperate
 
         ' gePrintStatus is a bit set: 1 drawing, 2 area table, 4 scale, 8 north arrow, 16 frame,
         ' 64 title, 128 move text.
-        chkZumenVisible.Checked = (gePrintStatus And 1) = 1
-        chkHyouVisible.Checked = (gePrintStatus And 2) = 2
-        chkScaleVisible.Checked = (gePrintStatus And 4) = 4
-        chkTitleVisible.Checked = (gePrintStatus And 64) = 64
-        chkHouiVisible.Checked = (gePrintStatus And 8) = 8
-        chkWakuVisible.Checked = (gePrintStatus And 16) = 16
-        chkZumenMoveText.Checked = (gePrintStatus And 128) = 128
+        chkZumenVisible.Checked = (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen
+        chkHyouVisible.Checked = (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou
+        chkScaleVisible.Checked = (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale
+        chkTitleVisible.Checked = (gePrintStatus And gnPrintStatusTitle) = gnPrintStatusTitle
+        chkHouiVisible.Checked = (gePrintStatus And gnPrintStatusHoui) = gnPrintStatusHoui
+        chkWakuVisible.Checked = (gePrintStatus And gnPrintStatusWaku) = gnPrintStatusWaku
+        chkZumenMoveText.Checked = (gePrintStatus And gnPrintStatusHen) = gnPrintStatusHen
 
         cboScaleValueInput.Text = previewInputScale.ToString()
 

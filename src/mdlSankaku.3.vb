@@ -471,7 +471,7 @@ FileLoadEnd:
 
         End If
 
-        If (gePrintStatus And 2) = 2 Then '0x02  'PO_TABLE
+        If (gePrintStatus And gnPrintStatusHyou) = gnPrintStatusHyou Then '0x02  'PO_TABLE
             'Set Hyou
             For m As Integer = 0 To statusHyou.Count - 1
                 If maxPointX < statusHyou(m).X Then maxPointX = statusHyou(m).X
@@ -480,7 +480,7 @@ FileLoadEnd:
 
         End If
 
-        If (gePrintStatus And 1) = 1 Then '0x01  'PO_ZUKEI
+        If (gePrintStatus And gnPrintStatusZumen) = gnPrintStatusZumen Then '0x01  'PO_ZUKEI
             'Set Zumen
             For m As Integer = 0 To statusZumen.Count - 1
                 If maxPointX < statusZumen(m).X Then maxPointX = statusZumen(m).X
@@ -496,7 +496,7 @@ FileLoadEnd:
             Next
         End If
 
-        If (gePrintStatus And 4) = 4 Then   'PO_ETC
+        If (gePrintStatus And gnPrintStatusScale) = gnPrintStatusScale Then   'PO_ETC
             If maxPointX < statusEtc(1).X Then maxPointX = statusEtc(1).X
             If maxPointY < statusEtc(1).Y Then maxPointY = statusEtc(1).Y
         End If
