@@ -194,9 +194,9 @@ Public Class ClassFileSaveSfc
             Dim dX As Single = CSng(statusZumen(i).X * fullWidth)
             ' Y is flipped against paperHeight because screen Y grows downward.
             Dim dY As Single = CSng(paperHeight - statusZumen(i).Y * fullWidth)
-            ' 57.29577951308232 is 180 / pi, so this converts degrees to radians.
-            Dim cosa As Double = Math.Cos(statusZumen(i).Angle / 57.29577951308232)
-            Dim sina As Double = Math.Sin(statusZumen(i).Angle / 57.29577951308232)
+            ' wDegToRad is 180 / pi, so this converts degrees to radians.
+            Dim cosa As Double = Math.Cos(statusZumen(i).Angle / wDegToRad)
+            Dim sina As Double = Math.Sin(statusZumen(i).Angle / wDegToRad)
             Dim drawFontStyle As FontStyle = New FontStyle()
             If statusZumen(i).FontStrikethrough Then drawFontStyle = drawFontStyle Or FontStyle.Strikeout
             If statusZumen(i).FontBold Then drawFontStyle = drawFontStyle Or FontStyle.Bold
@@ -224,7 +224,7 @@ Public Class ClassFileSaveSfc
 
                 'SFC文字列情報：順　繰返
                 Dim aStr As New List(Of String)
-                Dim dAngle As Double = statusZumen(i).Angle / 57.29577951308232
+                Dim dAngle As Double = statusZumen(i).Angle / wDegToRad
 
                 Dim dCosA As Double = Math.Cos(dAngle)
                 Dim dSinA As Double = Math.Sin(dAngle)
@@ -805,8 +805,8 @@ L0:
         Dim paperHeight As Integer = CInt(frmPreview.prnSetup.PageSettings.PaperSize.Width * gwConvertInchToMm * Convert.ToDouble(previewInputScale) / 1000.0# * 1000.0#)
         Dim fullWidth As Double = Convert.ToDouble(previewInputScale)
 
-        Dim cosa As Double = Math.Cos(statusEtc(1).Angle / 57.29577951308232)
-        Dim sina As Double = Math.Sin(statusEtc(1).Angle / 57.29577951308232)
+        Dim cosa As Double = Math.Cos(statusEtc(1).Angle / wDegToRad)
+        Dim sina As Double = Math.Sin(statusEtc(1).Angle / wDegToRad)
 
         Dim drawPen As Pen = Nothing
         Dim drawBrush As Brush = Nothing
@@ -830,7 +830,7 @@ L0:
         Dim txPt() As PointF = Nothing
         For i As Integer = 0 To ScaleXml.TextCount - 1
             ' The text point is rotated by minus the element angle, converted to radians.
-            ScaleXml.TextData(i).GetDrawTextPoint(txPt, statusEtc(1).X, statusEtc(1).Y, drawFont, statusEtc(1).Angle / 57.29577951308232 * -1)
+            ScaleXml.TextData(i).GetDrawTextPoint(txPt, statusEtc(1).X, statusEtc(1).Y, drawFont, statusEtc(1).Angle / wDegToRad * -1)
             sString = ScaleXml.TextData(i).text
             ' The point is moved down one text height in screen coordinates before the Y flip.
             txPt(0).Y += GetTextHeightMM(sString, drawFont)
@@ -840,7 +840,7 @@ L0:
 
 
         For i As Integer = 0 To ScaleXml.LineCount - 1
-            ScaleXml.LineData(i).GetDrawLinePoint(txPt, statusEtc(1).X, statusEtc(1).Y, statusEtc(1).Angle / 57.29577951308232 * -1)
+            ScaleXml.LineData(i).GetDrawLinePoint(txPt, statusEtc(1).X, statusEtc(1).Y, statusEtc(1).Angle / wDegToRad * -1)
             SaveFileSfcLine(sw, "4SCALE", "CONTINUOUS", 7, txPt(0).X * fullWidth, (paperHeight - txPt(0).Y * fullWidth), txPt(1).X * fullWidth, (paperHeight - txPt(1).Y * fullWidth))
             ' A line item with three points is written as two segments, first to second and second
             ' to third.
@@ -886,7 +886,7 @@ L0:
 
         Dim txPt() As PointF = Nothing
         For i As Integer = 0 To HouiXml.TextCount - 1
-            HouiXml.TextData(i).GetDrawTextPoint(txPt, statusEtc(2).X, statusEtc(2).Y, drawFont, statusEtc(2).Angle / 57.29577951308232 * -1)
+            HouiXml.TextData(i).GetDrawTextPoint(txPt, statusEtc(2).X, statusEtc(2).Y, drawFont, statusEtc(2).Angle / wDegToRad * -1)
             sString = HouiXml.TextData(i).text
             txPt(0).Y += GetTextHeightMM(sString, drawFont)
             dTextHeight = GetTextHeightMM(sString, drawFont) * Convert.ToSingle(previewInputScale) / 1000.0F * 1000.0F
@@ -894,7 +894,7 @@ L0:
         Next i
 
         For i As Integer = 0 To HouiXml.LineCount - 1
-            HouiXml.LineData(i).GetDrawLinePoint(txPt, statusEtc(2).X, statusEtc(2).Y, statusEtc(2).Angle / 57.29577951308232 * -1)
+            HouiXml.LineData(i).GetDrawLinePoint(txPt, statusEtc(2).X, statusEtc(2).Y, statusEtc(2).Angle / wDegToRad * -1)
             SaveFileSfcLine(sw, "4HOUI", "CONTINUOUS", 7, txPt(0).X * fullWidth, (paperHeight - txPt(0).Y * fullWidth), txPt(1).X * fullWidth, (paperHeight - txPt(1).Y * fullWidth))
             If txPt.Length > 2 Then SaveFileSfcLine(sw, "4HOUI", "CONTINUOUS", 7, txPt(1).X * fullWidth, (paperHeight - txPt(1).Y * fullWidth), txPt(2).X * fullWidth, (paperHeight - txPt(2).Y * fullWidth))
         Next i

@@ -728,8 +728,8 @@ ErrorHandler:
             ' more than 10 pixels from the last anchor is one step of 1.5.
             If mouseY > eventArgs.Y Then
                 ' Zooming in stops at this lower bound of viewScale; zooming out stops at
-                ' 0.17636684303351.
-                If viewScale > 0.00017636684303351 Then
+                ' viewScaleMin.
+                If viewScale > viewScaleMax Then
                     viewScale = viewScale / 1.5
                     'フォームの大きさと倍率 1.5 からセンタ座標が導かれる理屈はありません。
                     '完全に経験値で求められた係数です。  
@@ -746,7 +746,7 @@ ErrorHandler:
                     BranchOperation(System.Windows.Forms.Keys.None, 0)
                 End If
             Else
-                If viewScale < 0.17636684303351 Then
+                If viewScale < viewScaleMin Then
                     viewScale = viewScale * 1.5
                     'フォームの大きさと倍率 1.5 からセンタ座標が導かれる理屈はありません。
                     '完全に経験値で求められた係数です。  
@@ -860,7 +860,7 @@ ErrorHandler:
 
         ' A positive Delta, wheel turned away from the user, zooms in.
         If eventArgs.Delta > 0 Then
-            If viewScale > 0.00017636684303351 Then
+            If viewScale > viewScaleMax Then
                 viewScale = viewScale / 1.5
                 'フォームの大きさと倍率 1.5 からセンタ座標が導かれる理屈はありません。
                 '完全に経験値で求められた係数です。  
@@ -877,7 +877,7 @@ ErrorHandler:
                 BranchOperation(System.Windows.Forms.Keys.None, 0)
             End If
         Else
-            If viewScale < 0.17636684303351 Then
+            If viewScale < viewScaleMin Then
                 viewScale = viewScale * 1.5
                 'フォームの大きさと倍率 1.5 からセンタ座標が導かれる理屈はありません。
                 '完全に経験値で求められた係数です。  
@@ -1158,10 +1158,10 @@ ErrorHandler:
         End If
 
         ' Blocked at the lower bound of viewScale; ZoomOut has the upper bound.
-        If viewScale > 0.00017636684303351 Then
+        If viewScale > viewScaleMax Then
             viewScale = viewScale / 1.5
             ' クリックのたび1.5倍
-            If viewScale < 0.00017636684303351 Then viewScale = 0.00017636684
+            If viewScale < viewScaleMax Then viewScale = 0.00017636684
             ' Same rule as the wheel zoom with the cursor taken at the client centre, so the
             ' middle of the client area keeps its world point. Example: width 600, centre X 100
             ' gives 150 + 150 = 300, and (300 + 300) / 1.5 = 400 = 100 + 300.
@@ -1202,10 +1202,10 @@ ErrorHandler:
             Exit Sub
         End If
 
-        If viewScale < 0.17636684303351 Then
+        If viewScale < viewScaleMin Then
             viewScale = viewScale * 1.5
             ' クリックのたび2/3
-            If viewScale > 0.17636684303351 Then viewScale = 0.17636684
+            If viewScale > viewScaleMin Then viewScale = 0.17636684
             ' Reverse of ZoomIn: (centre + width / 2) / 1.5 - width / 2 = 2/3 centre - width / 6,
             ' so the middle of the client area stays in place. Y adds height / 6 because screen y
             ' runs opposite to world y.

@@ -41,7 +41,7 @@ Friend Module mdlDraw
         ' one runs. L1 is reached by falling through, and any error is logged there.
         On Error Resume Next
         ' Degrees to radians; 57.2957… is 180/π, so 90 gives about 1.5708.
-        Ang = CSng(Ang / 57.29577951308232)
+        Ang = CSng(Ang / wDegToRad)
         Dim lineWidth As Single
         Dim zoomPer As Double
         Dim cosA As Double = Math.Cos(Ang)
@@ -552,7 +552,7 @@ L0:
         Dim scaleBrush As Brush = Nothing
         Dim scaleFont As Font = Nothing
         ' Degrees to radians with the sign reversed.
-        Ang = CSng(-Ang / 57.29577951308232)
+        Ang = CSng(-Ang / wDegToRad)
         Select Case Mode
             Case 1
                 Dim fontSize As Single
@@ -853,7 +853,7 @@ L1:
         Dim fontZoomPer As Single
         Dim lineWidth As Single
         ' Degrees to radians with the sign reversed.
-        Dim angleRad As Single = CSng(-statusEtc(2).Angle / 57.29577951308232)
+        Dim angleRad As Single = CSng(-statusEtc(2).Angle / wDegToRad)
         Select Case Mode
             Case 1
                 Dim fontSize As Single
@@ -965,7 +965,7 @@ L2:
             Dim target As ClassSankaku = Sankaku(SankakuNum)
             If Len(target.GetBangouText(HenNum)) > 0 Then
                 ' SLA is in radians and is converted to degrees for drawing.
-                DrawStringAnglePer(g, textFont, textBrush, target.GetBangouText(HenNum), target(HenNum), target.SLY(HenNum), target.SLA(HenNum) * 57.29577951308232, zoomPer, fontZoomPer, hoseiX, hoseiY)
+                DrawStringAnglePer(g, textFont, textBrush, target.GetBangouText(HenNum), target(HenNum), target.SLY(HenNum), target.SLA(HenNum) * wDegToRad, zoomPer, fontZoomPer, hoseiX, hoseiY)
             End If
         Else
             For i As Integer = sankakuCount(ZumNum) + 1 To sankakuCount(ZumNum + 1)
@@ -984,7 +984,7 @@ L2:
                     End Select
                     ' A position of -1 marks a label that has no place yet.
                     If Len(bangou) > 0 AndAlso target(j) <> -1 AndAlso Not (target.SLY(j) = -1) Then
-                        DrawStringAnglePer(g, textFont, textBrush, bangou, target(j), target.SLY(j), target.SLA(j) * 57.29577951308232, zoomPer, fontZoomPer, hoseiX, hoseiY)
+                        DrawStringAnglePer(g, textFont, textBrush, bangou, target(j), target.SLY(j), target.SLA(j) * wDegToRad, zoomPer, fontZoomPer, hoseiX, hoseiY)
                     End If
                 Next
             Next
