@@ -210,9 +210,8 @@ Module mdlMeasureText
     End Function
 
     ''' <summary>
-    ''' Scans the bitmap for pixels that differ from backColor. The names do not match the axes: top
-    ''' holds the first inked column x, right the last inked column, bottom the first inked row y,
-    ''' and left the last inked row.
+    ''' Scans the bitmap for pixels that differ from backColor: left and right are the first and
+    ''' last inked columns, top and bottom the first and last inked rows.
     ''' </summary>
     Private Function MeasureForegroundArea(ByVal bmp As Bitmap,
         ByVal backColor As Color) As Rectangle
@@ -223,27 +222,27 @@ Module mdlMeasureText
         Dim imgHeight As Integer = bmp.Height
         'チェックする位置
         Dim x As Integer, y As Integer
-        '上
-        Dim top As Integer = -1
+        '左
+        Dim left As Integer = -1
         For x = 0 To imgWidth - 1
             For y = 0 To imgHeight - 1
                 If bmp.GetPixel(x, y).ToArgb <> secBColor Then
-                    top = x
+                    left = x
                     Exit For
                 End If
             Next y
-            If 0 <= top Then
+            If 0 <= left Then
                 Exit For
             End If
         Next x
         ' No pixel differs from the background, as with text made only of spaces, so the result is
         ' Rectangle.Empty with zero width and height.
-        If top < 0 Then
+        If left < 0 Then
             Return Rectangle.Empty
         End If
         '右
         Dim right As Integer = -1
-        For x = imgWidth - 1 To top + 1 Step -1
+        For x = imgWidth - 1 To left + 1 Step -1
             For y = 0 To imgHeight - 1
                 If bmp.GetPixel(x, y).ToArgb <> secBColor Then
                     right = x
@@ -256,14 +255,30 @@ Module mdlMeasureText
         Next x
         ' Ink was found in only one column, so the right edge equals the left edge.
         If right < 0 Then
-            right = top
+            right = left
         End If
-        '下
-        Dim bottom As Integer = -1
+        '上
+        Dim top As Integer = -1
         For y = 0 To imgHeight - 1
             ' Rows are scanned only between the inked columns already found, which limits the
             ' number of GetPixel calls.
-            For x = top To right
+            For x = left To right
+                If bmp.GetPixel(x, y).ToArgb <> secBColor Then
+                    top = y
+                    Exit For
+                End If
+            Next x
+            If 0 <= top Then
+                Exit For
+            End If
+        Next y
+        If top < 0 Then
+            Return Rectangle.Empty
+        End If
+        '下
+        Dim bottom As Integer = -1
+        For y = imgHeight - 1 To top + 1 Step -1
+            For x = left To right
                 If bmp.GetPixel(x, y).ToArgb <> secBColor Then
                     bottom = y
                     Exit For
@@ -274,26 +289,10 @@ Module mdlMeasureText
             End If
         Next y
         If bottom < 0 Then
-            Return Rectangle.Empty
-        End If
-        '左
-        Dim left As Integer = -1
-        For y = imgHeight - 1 To bottom + 1 Step -1
-            For x = top To right
-                If bmp.GetPixel(x, y).ToArgb <> secBColor Then
-                    left = y
-                    Exit For
-                End If
-            Next x
-            If 0 <= left Then
-                Exit For
-            End If
-        Next y
-        If left < 0 Then
-            left = bottom
+            bottom = top
         End If
 
-        Return New Rectangle(top, bottom, right - top + 1, left - bottom + 1)
+        Return New Rectangle(left, top, right - left + 1, bottom - top + 1)
     End Function
 
     Friend Function GetTextLineHeight(fnt As Font) As Integer
