@@ -997,9 +997,6 @@ EndSub:
                 Using w As New System.IO.StreamWriter(Heron3.gsAppPath & "Update\update.lst")
 
                     w.Write(r.ReadToEnd)
-                    w.Close()
-                    r.Close()
-
                 End Using
             End Using
 
