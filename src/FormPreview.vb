@@ -240,7 +240,7 @@ L0:
                     wPage2WidthMM = prnSetup.PageSettings.PaperSize.Width
                 Else
                     'ここでは横方向の長さがプレビューの幅になってしまうべきだ
-                    wPage2WidthMM = prnSetup.PageSettings.PaperSize.Height / gwConvertPixelToInch
+                    wPage2WidthMM = prnSetup.PageSettings.PaperSize.Height
                 End If
 
         End Select
@@ -308,7 +308,7 @@ L0:
 
     Private Sub FormPreview_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles MyBase.PreviewKeyDown
         On Error Resume Next
-        ProcPreviewKeyDown(e)
+        '同じキーでフォームの KeyDown（ProcFormKeyDown）も来るので、ここでは処理しない
         If Err.Number Then Err.Clear()
     End Sub
 

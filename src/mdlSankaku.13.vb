@@ -45,7 +45,7 @@ Partial Module mdlSankaku
 
         For ii = 1 To sankakuGunCount
             statusHyou.Item(ii).Retusu = 1
-            statusHyou.Item(ii).FromNum = sankakuCount(ii) + ii + 1
+            statusHyou.Item(ii).FromNum = sankakuCount(ii) + ii * 2 - 1
 
             If statusZumen.Item(ii).Sonota = "" Then
                 ' Untitled drawings get no name. Other names lose their last four characters, e.g.
@@ -71,9 +71,9 @@ Partial Module mdlSankaku
         statusHyou.Item(sankakuGunCount + 1).Sonota = ""
 
         statusHyou.Item(sankakuGunCount + 2).Retusu = 1
-        ' Start of the slot after the summary: summary start plus its N + 1 group and header rows
-        ' plus the extra rows.
-        statusHyou.Item(sankakuGunCount + 2).FromNum = sankakuCount(sankakuGunCount + 1) + sankakuGunCount * 2 + 1 + sankakuGunCount + 1 + HyouKoujyo.Rows
+        ' Start of the slot after the summary: summary start plus its N group rows, header and total
+        ' row plus the extra rows.
+        statusHyou.Item(sankakuGunCount + 2).FromNum = sankakuCount(sankakuGunCount + 1) + sankakuGunCount * 2 + 1 + sankakuGunCount + 2 + HyouKoujyo.Rows
 
         '2018/03/02
         '座標は種別番号指定によって変化するものであり、

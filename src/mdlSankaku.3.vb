@@ -26,6 +26,7 @@ Partial Module mdlSankaku
         On Error Resume Next
 
         Dim bNewFile As Boolean
+        Dim bGunCountUp As Boolean
         Dim nFileVersion As Integer
 
         '追加読み込みの時
@@ -148,9 +149,13 @@ Partial Module mdlSankaku
                                 If nPrevEtcId = -2 Then
                                     '2021/06/28
                                     FileLoadKoujyoOnly(db)
+                                    db.ConnectionClose("FileOpenCheck", True)
+                                    db.ConnectionDispose()
                                     Return False
                                 End If
                             ElseIf fdlgSelectGun.DialogResult = DialogResult.Cancel Then
+                                db.ConnectionClose("FileOpenCheck", True)
+                                db.ConnectionDispose()
                                 Return False
                             End If
                         End Using
@@ -179,6 +184,7 @@ Partial Module mdlSankaku
             '図面の初期化は判別式ではなく別途、その直前でしておく
             If sankakuGunCount = 0 Then InitAll() : bNewFile = True
             sankakuGunCount += 1
+            bGunCountUp = True
             ' Grows sankakuFile so the slot after the current drawing exists.
             If sankakuFile.Length - 1 < sankakuGunCount + 1 Then ReDim Preserve sankakuFile(sankakuGunCount + 1)
 
@@ -311,8 +317,8 @@ Partial Module mdlSankaku
 FileLoadEnd:
         If Err.Number Then
             FileClose(1)
-            ' Undoes the increment of the drawing count, but never below 0.
-            sankakuGunCount -= 1
+            ' Undoes the increment of the drawing count, if it was made, but never below 0.
+            If bGunCountUp Then sankakuGunCount -= 1
             If sankakuGunCount < 0 Then sankakuGunCount = 0
             frmMain.SetTitle()
             ErrorShori("FileVersion : " & FileVersion)

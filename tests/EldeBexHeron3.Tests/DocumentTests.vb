@@ -207,6 +207,9 @@ Public Class DocumentTests
                                                         End Sub))
             Assert.Equal({"lot", "（控除項目：1行）"}, listed)
         Next
+        ' The copy read for the list is let go after the deductions are taken.
+        Dim ls = Process.Start(New ProcessStartInfo("ls", "-l /proc/" & Process.GetCurrentProcess().Id & "/fd") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.DoesNotContain("ReadTemp", ls.StandardOutput.ReadToEnd())
 
         Dim state = App.Run(Function()
                                 Dim g = Op(Of C1FlexGrid)("gridGunList")

@@ -131,14 +131,18 @@ Public Class PreviewScreenTests
     Public Sub PaperSetupSetsTheSheetAndKeepsTheFrameToTheEdges()
         Assert.Equal("A3 True", mOffered)
         Dim before = App.Run(Function() New Single() {statusEtc(4).X, statusTitle(1).X})
-        Modal(frmPreviewOperate, "cmdFunctionPaper")
-        Dim dlg = App.Dialog("FormDialogPrinterSetting")
-        App.Run(Sub()
-                    AppFixture.Ctl(Of ComboBox)(dlg, "cboSize").SelectedItem = "A4"
-                    AppFixture.Ctl(Of RadioButton)(dlg, "optPort").Checked = True
-                    AppFixture.Ctl(Of Button)(dlg, "cmdOK").PerformClick()
-                End Sub)
-        Closed(dlg)
+        Dim paper = Function(size As String, orientation As String)
+                        Modal(frmPreviewOperate, "cmdFunctionPaper")
+                        Dim dlg = App.Dialog("FormDialogPrinterSetting")
+                        App.Run(Sub()
+                                    AppFixture.Ctl(Of ComboBox)(dlg, "cboSize").SelectedItem = size
+                                    AppFixture.Ctl(Of RadioButton)(dlg, orientation).Checked = True
+                                    AppFixture.Ctl(Of Button)(dlg, "cmdOK").PerformClick()
+                                End Sub)
+                        Closed(dlg)
+                        Return App.Run(Function() printPaperScale)
+                    End Function
+        paper("A4", "optPort")
         Dim after = App.Run(Function()
                                 Dim sz As SizeF
                                 frmPreview.GetPaperSizeMM(sz)
@@ -151,6 +155,8 @@ Public Class PreviewScreenTests
         Assert.Equal(10, CSng(after(4)), 1)
         Assert.Equal(before(1), CSng(after(5)))
         Assert.True(CBool(after(6)))
+        ' Ledger is defined wider than tall: turned, it is the same sheet as Tabloid upright.
+        Assert.Equal(paper("Tabloid", "optPort"), paper("Ledger", "optLand"))
     End Sub
 
     <Fact>
@@ -283,9 +289,11 @@ Public Class PreviewScreenTests
                                  Op(Of ComboBox)("cboMensekiRetu").SelectedIndex = 1
                                  Dim one = HyouKazu
                                  Op(Of ComboBox)("cboMensekiRetu").SelectedIndex = 0
-                                 Return New Object() {HyouPos(1).Col2Left, HyouPos(2).Col2Left, HyouPos(1).RowHeight, one, HyouKazu}
+                                 ' Each table's start row is the one before it plus that table's rows.
+                                 Dim starts = String.Join(",", Enumerable.Range(1, 3).Select(Function(i) statusHyou(i + 1).FromNum - statusHyou(i).FromNum))
+                                 Return New Object() {HyouPos(1).Col2Left, HyouPos(2).Col2Left, HyouPos(1).RowHeight, one, HyouKazu, starts, Hyou(1).Rows & "," & Hyou(2).Rows & "," & HyouSoukatu.Rows}
                              End Function)
-        Assert.Equal(New Object() {4D, 4D, 2D, 2, 0}, layout)
+        Assert.Equal(New Object() {4D, 4D, 2D, 2, 0, "3,3,4", "3,3,4"}, layout)
 
         App.Run(Sub() Panel("radioSelecterSoukatu"))
         AddDeduction("3", "4.5")
@@ -450,10 +458,15 @@ Public Class PreviewScreenTests
         Dim undone = App.Run(Function()
                                  Panel("radioSelecterZumen")
                                  Op(Of ComboBox)("cboScaleValueInput").Text = "500"
+                                 Op(Of ComboBox)("cboScaleValueInput").Text = "300"
+                                 ' One Ctrl+Z on the sheet, which holds the focus: the form gets PreviewKeyDown, then KeyDown.
+                                 AppFixture.Raise(frmPreview, "OnPreviewKeyDown", New PreviewKeyDownEventArgs(Keys.Control Or Keys.Z))
+                                 AppFixture.Raise(frmPreview, "OnKeyDown", New KeyEventArgs(Keys.Control Or Keys.Z))
+                                 Dim once = previewInputScale
                                  Click("cmdFunctionUndo")
-                                 Return previewInputScale
+                                 Return New Decimal() {once, previewInputScale}
                              End Function)
-        Assert.Equal(200D, undone)
+        Assert.Equal({500D, 200D}, undone)
 
         ' 終了 → No after a save: the plain question (no panel field is validated into an edit), and
         ' the panel keeps its resize helper for the size change below.
