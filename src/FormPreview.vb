@@ -307,9 +307,7 @@ L0:
     End Sub
 
     Private Sub FormPreview_PreviewKeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles MyBase.PreviewKeyDown
-        On Error Resume Next
         '同じキーでフォームの KeyDown（ProcFormKeyDown）も来るので、ここでは処理しない
-        If Err.Number Then Err.Clear()
     End Sub
 
 
